@@ -1,0 +1,491 @@
+Imports System.IO
+Imports System.Reflection
+Imports SocketTools
+
+Partial Public Class frmMainNew
+    Inherits DevExpress.XtraEditors.XtraForm
+
+    Public Sub SetApplicationTitle()
+        'setup Main form title
+        On Error GoTo Handler
+
+        Dim CheckAlternateVersionAreaDetails As Integer = EncoderCount()
+
+        Dim tmpText As String = ""
+
+        tmpText = "LiveStream" & " " & "v" & CurrentVersion() & " " & "[" & If(Is_IDE(), "Licensed - IDE", If(IsLicenseValid(), LicenseObject.ExpiryDateText, License.LicenseText)) & "]" & If(AlternateVersionArea.ToUpper.Length > 0, " [" & AlternateVersionArea.ToUpper & "]", "") & If(MetaSyncEnabled, " [MS:" & MetaSyncStation & "]", "")
+        Me.Text = tmpText
+Handler:
+        WriteToErrorLog(MethodBase.GetCurrentMethod.DeclaringType.Name & " (" & MethodBase.GetCurrentMethod.Name & ")", , , False)
+    End Sub
+
+    Private Sub HandleFormLoad(sender As Object, e As EventArgs)
+
+        On Error GoTo Handler
+
+        If IsLicenseValid() = False Then
+            If Is_IDE() = True Then
+                hasALicense = True
+            Else
+                hasALicense = License.HasALicense
+            End If
+        Else
+            If Is_IDE() = True Then
+                hasALicense = True
+            Else
+                hasALicense = LicenseObject._HasALicense
+            End If
+            If MetaSyncStation > 1 Then
+                If LicenseObject.MultiStationLimit.Contains(CStr(MetaSyncStation)) = False Then
+                    hasALicense = False
+                End If
+            End If
+        End If
+        If hasALicense = True Then
+
+            'maintenance jobs
+            For StartMaintenanceAt As Integer = 0 To 23
+
+                If Now.Hour = StartMaintenanceAt And Now.Minute = 1 Then
+
+                    'restart internet server + clean database files and backup and run some tests
+
+                    Dim MS As New Maintenance
+                    MS.StartMaintenance()
+
+                    CloseInternetServerRoutine()
+
+                End If
+
+                StartMaintenanceAt += 4
+            Next
+
+        End If
+
+        'update main form title
+        SetApplicationTitle()
+
+Handler:
+        WriteToErrorLog(MethodBase.GetCurrentMethod.DeclaringType.Name & " (" & MethodBase.GetCurrentMethod.Name & ")", , , False)
+
+    End Sub
+
+    Private Sub OnMetaCommandReceived(sender As Object, e As InternetServer.ReadEventArgs)
+        'meta data retrieval
+
+        Dim varBuffer As String = ""
+        is_InternetServer_Meta.Read(e.Handle, varBuffer)
+        varBuffer = varBuffer.Trim
+
+        Try
+
+            If varBuffer <> "" Then
+                If varBuffer.Length > 1 Then
+
+                    ShowDebugText("Incoming Command: " & varBuffer, True, True)
+
+                    Dim ItemSgl As String = ""
+                    Dim Item As String = ""
+
+                    'ARTIST={0}&TITLE={1}
+                    Dim arrBatchCommands() As String = varBuffer.Split("&"c)
+                    For Each Param In arrBatchCommands
+
+                        Dim arrBatchCommand() As String = Param.Split("="c)
+                        If arrBatchCommand.Count > 1 Then
+                            Select Case arrBatchCommand(0).ToUpper.Trim
+                                Case "ARTIST"
+                                    ItemSgl = arrBatchCommand(1).Trim
+                                    ItemSgl = Uri.UnescapeDataString(ItemSgl)
+                                Case "TITLE"
+                                    Item = arrBatchCommand(1).Trim
+                                    Item = Uri.UnescapeDataString(Item)
+                            End Select
+                        End If
+
+                    Next
+
+                    Dim metaText As String = ""
+                    Dim SplitChar As String = GetSetting("Settings", "MetaCaptureSeparator", "-").ToString.Trim
+                    If SplitChar = "" Then SplitChar = "-"
+                    SplitChar = " " & SplitChar & " "
+                    If Val(GetSetting("Settings", "MetaCapturePriority", 0)) = 0 Then
+                        metaText = ItemSgl & If(Item <> "", IIf(ItemSgl <> "", SplitChar, "") & Item, "")
+                    Else
+                        metaText = Item & If(ItemSgl <> "", IIf(Item <> "", SplitChar, "") & ItemSgl, "")
+                    End If
+
+                    Me.BeginInvoke(Sub()
+                                       Me.ui_CurrentHostSong = metaText
+                                       UpdateMetaDisplay()
+                                   End Sub)
+
+                    _currentMetadata = metaText
+
+                    'send ok to server
+                    Dim is_InternetServerResponseData As String = "Ok" & vbCrLf
+                    is_InternetServerConnection.Write(e.Handle, is_InternetServerResponseData, is_InternetServerResponseData.Length)
+
+                End If
+            End If
+
+        Catch ex As Exception
+            Dim is_InternetServerResponseData As String = "Fail (" & Err.Description & ")" & vbCrLf
+            is_InternetServerConnection.WriteLine(e.Handle, is_InternetServerResponseData, is_InternetServerResponseData.Length)
+        End Try
+
+    End Sub
+
+    Private Sub UpdateLevels(ByRef M As Integer, ByRef S As Integer)
+        On Error GoTo Handler
+        _leftLevel = M
+        _rightLevel = S
+Handler:
+        WriteToErrorLog(MethodBase.GetCurrentMethod.DeclaringType.Name & " (" & MethodBase.GetCurrentMethod.Name & ")", , , False)
+    End Sub
+
+    Private Sub LogMessage(ByRef txt As String)
+        'just to centralize the single debug output
+        ShowDebugText(txt, True, True)
+    End Sub
+
+    Private Sub RefreshMetaFile(sender As Object, e As EventArgs)
+
+        Static _metaFileTimestamp As Date = "00:00:00"
+        Dim metaFile As String = GetSetting("Settings", "MetaFile", "")
+        If Val(GetSetting("Settings", "MetaCaptureOption", 0)) = 1 Then
+            'file
+            If File.Exists(metaFile) Then
+                Dim fInf = File.GetLastWriteTime(metaFile)
+                If fInf <> _metaFileTimestamp Then
+
+                    Try
+
+                        Dim MetaInfo As String = ""
+                        If GetSetting("Settings", "MetaFirstLine", 0) Then
+                            Dim fileLines = File.ReadLines(metaFile, System.Text.Encoding.UTF7)
+                            If fileLines.Count > 0 Then
+                                MetaInfo = fileLines.ElementAtOrDefault(0)
+                            End If
+                        Else
+                            Dim allLines As String() = File.ReadAllLines(metaFile, System.Text.Encoding.UTF7)
+                            For z As Integer = 0 To allLines.Count - 1 Step 1
+                                MetaInfo += allLines(z) & IIf(z < allLines.Count - 1, " - ", "")
+                            Next
+                        End If
+
+                        If GetSetting("Settings", "MetaFileReverse", False) Then
+                            Dim parts() As String = MetaInfo.Split(New Char() {GetSetting("Settings", "MetaFileSeperator", "-").ToString.Trim})
+                            If UBound(parts) > 0 Then MetaInfo = parts(1) & GetSetting("Settings", "MetaFileSeperator", "-") & parts(0)
+                        End If
+
+                        _currentMetadata = MetaInfo
+                        _metaFileTimestamp = fInf
+
+                    Catch ex As Exception
+
+                    End Try
+
+                End If
+            End If
+        End If
+
+    End Sub
+
+    Private Sub frmMainNew_FormClosing(sender As Object, e As FormClosingEventArgs)
+
+        If e.CloseReason = CloseReason.UserClosing Then
+            'give them the option to not close
+            If MsgBox("Are you sure you wish to close LiveStream?", vbQuestion + vbYesNo, "Close?") = vbNo Then
+                e.Cancel = True
+                Exit Sub
+            Else
+                CloseProgramRoutine()
+            End If
+        Else
+            CloseProgramRoutine()
+        End If
+
+    End Sub
+
+    Public Sub CloseProgramRoutine()
+
+        'the main form was closed so close all sub forms
+        On Error GoTo Handler
+
+        'license object
+        If IsNothing(LicenseObject) = False Then LicenseObject.Disconnect()
+
+        'close the internet servers
+        is_InternetServerConnection.[Stop]()
+        is_InternetServer_Meta.[Stop]()
+
+        WebServerObject.Dispose()
+
+        'switch off all encoders
+        For Each cnt As ctlEncoder In pnlEncoders.Controls
+            cnt.tglActive.IsOn = False
+        Next
+
+        StopLogging()
+
+        'save settings
+        SaveAllSettings()
+
+        'close bass
+        MainEncoder.Dispose()
+
+        'force close all
+        CloseAllForms(Me)
+        For f As Integer = Application.OpenForms.Count - 1 To 0 Step -1
+            Dim fm As Form = Application.OpenForms(f)
+            If fm.Name <> "frmMainNew" Then
+                fm.Close()
+            End If
+        Next
+
+        'objects only (not forms)
+        If IsNothing(LicenseObject) = False Then LicenseObject.Dispose()
+
+Handler:
+        WriteToErrorLog(MethodBase.GetCurrentMethod.DeclaringType.Name & " (" & MethodBase.GetCurrentMethod.Name & ")", , , False)
+
+    End Sub
+
+    Private Sub tmrSplash_Tick(sender As Object, e As EventArgs)
+        'splash screen
+        tmrSplash.Enabled = False
+        MetaCapture()
+        SetEncodersActive(True)
+        UpdateOutputMonitor()
+    End Sub
+
+    Private Sub SetWarningMeterColors()
+        barFadeEmergency()
+        Me.BeginInvoke(Sub()
+                           barLeft.ColorLower = Color.LightPink
+                           barLeft.ColorMiddle = Color.Pink
+                           barLeft.ColorJustOver = Color.HotPink
+                           barLeft.ColorPeak = Color.Red
+                           barRight.ColorLower = barLeft.ColorLower
+                           barRight.ColorMiddle = barLeft.ColorMiddle
+                           barRight.ColorJustOver = barLeft.ColorJustOver
+                           barRight.ColorPeak = barLeft.ColorPeak
+                       End Sub)
+    End Sub
+
+    Private Sub SetNormalMeterColors()
+        FadeEmergencyFile()
+        Me.BeginInvoke(Sub()
+                           barLeft.ColorLower = Color.Green
+                           barLeft.ColorMiddle = Color.GreenYellow
+                           barLeft.ColorJustOver = Color.Orange
+                           barLeft.ColorPeak = Color.Red
+                           barRight.ColorLower = barLeft.ColorLower
+                           barRight.ColorMiddle = barLeft.ColorMiddle
+                           barRight.ColorJustOver = barLeft.ColorJustOver
+                           barRight.ColorPeak = barLeft.ColorPeak
+                       End Sub)
+    End Sub
+
+    Private Sub HandleNoOp(sender As Object, e As EventArgs) Handles pnlControl.Click
+
+    End Sub
+
+    Private Sub OnResetRequested(sender As Object, e As EventArgs)
+        ResetApplication()
+    End Sub
+
+    Private Sub OnSocketCommandReceived(sender As Object, e As InternetServer.ReadEventArgs)
+
+        Try
+
+            Dim isBuffer As String = ""
+            is_InternetServer_Meta.Read(e.Handle, isBuffer)
+
+            If isBuffer.Trim <> "" Then
+
+                ShowDebugText("Incoming Socket Command: " & isBuffer, True, True)
+
+                Dim sCommand() As String = isBuffer.Trim.ToUpper.Split(" "c)
+                Select Case sCommand(0)
+
+                    Case "SILENCEDETECTOR"
+
+                        If sCommand(1).Trim = "ON" Then
+                            SaveSetting("Settings", "OnSilenceEmergencyFile", True)
+                            SaveSetting("Settings", "EmailSilence", True)
+                        End If
+                        If sCommand(1).Trim = "OFF" Then
+                            SaveSetting("Settings", "OnSilenceEmergencyFile", False)
+                            SaveSetting("Settings", "EmailSilence", False)
+                        End If
+
+                        Me.BeginInvoke(Sub()
+                                           ApplySilenceSettingsRemotely()
+                                       End Sub)
+
+                    Case "FILEPLAY"
+
+                        If sCommand.Count > 1 Then
+                            Dim sFileName As String = Space_Pop(sCommand, " ", 1, -1)
+                            MainEncoder.PlayAnyFile(sFileName, False)
+                        End If
+
+                    Case "FILEPLAY_LOOP"
+
+                        If sCommand.Count > 1 Then
+                            Dim sFileName As String = Space_Pop(sCommand, " ", 1, -1)
+                            MainEncoder.PlayAnyFile(sFileName, True)
+                        End If
+
+                    Case "FILEFADE"
+
+                        MainEncoder.FadeAnyFile()
+
+                    Case "FILESTOP"
+
+                        MainEncoder.StopAnyFile()
+
+                    Case "START"
+
+                        If UBound(sCommand) > 0 Then
+                            If sCommand(1).Contains("*") Then
+                                Dim StationCode As String = sCommand(1).Substring(0, sCommand(1).IndexOf("*"))
+                                Me.BeginInvoke(Sub()
+                                                   For Each enc As ctlEncoder In pnlEncoders.Controls
+                                                       If enc.Name.ToUpper.StartsWith(StationCode) Then enc.tglActive.IsOn = True
+                                                   Next
+                                               End Sub)
+                            Else
+                                Me.BeginInvoke(Sub()
+                                                   For Each enc As ctlEncoder In pnlEncoders.Controls
+                                                       If enc.Name.ToUpper = sCommand(1) Then enc.tglActive.IsOn = True
+                                                   Next
+                                               End Sub)
+                            End If
+                        Else
+                            Me.BeginInvoke(Sub()
+                                               For Each enc As ctlEncoder In pnlEncoders.Controls
+
+                                                   enc.tglActive.IsOn = True
+
+                                               Next
+                                           End Sub)
+                        End If
+
+                    Case "STOP"
+
+                        If UBound(sCommand) > 0 Then
+                            If sCommand(1).Contains("*") Then
+                                Dim StationCode As String = sCommand(1).Substring(0, sCommand(1).IndexOf("*"))
+                                Me.BeginInvoke(Sub()
+                                                   For Each enc As ctlEncoder In pnlEncoders.Controls
+                                                       If enc.Name.ToUpper.StartsWith(StationCode) Then enc.tglActive.IsOn = False
+                                                   Next
+                                               End Sub)
+                            Else
+                                Me.BeginInvoke(Sub()
+                                                   For Each enc As ctlEncoder In pnlEncoders.Controls
+                                                       If enc.Name.ToUpper = sCommand(1) Then enc.tglActive.IsOn = False
+                                                   Next
+                                               End Sub)
+                            End If
+                        Else
+                            Me.BeginInvoke(Sub()
+                                               For Each enc As ctlEncoder In pnlEncoders.Controls
+
+                                                   enc.tglActive.IsOn = False
+
+                                               Next
+                                           End Sub)
+                        End If
+
+                End Select
+
+            End If
+
+        Catch ex As Exception
+            WriteToErrorLog(MethodBase.GetCurrentMethod.DeclaringType.Name & " (" & MethodBase.GetCurrentMethod.Name & ")", , , False)
+        End Try
+
+    End Sub
+
+    Private Sub OnMinuteTimerTick(sender As Object, e As EventArgs)
+        Dim minutesToday As Integer = DateDiff(DateInterval.Minute, CDate(Now.Date & " 00:00:00"), Now)
+        If MixerChannel <> 0 And MixerChannelNoDsp <> 0 And (minutesToday Mod _deviceIndex = 0 And _lastTimerMinute <> minutesToday) Or _forceTimerTick Then
+            _lastTimerMinute = minutesToday
+            _forceTimerTick = False
+            StartLogging(_mixerChannelHandle <> 0)
+        End If
+
+    End Sub
+
+    Private Sub OnBufferTimerTick(sender As Object, e As EventArgs)
+
+        On Error Resume Next
+        tmrBuffer.Stop()
+
+    End Sub
+
+    Private Sub RestoreFromTray(sender As Object, e As EventArgs)
+        Me.Visible = True
+        Me.WindowState = FormWindowState.Normal
+        frmTransparencyForm.Visible = False
+        If Me.Location.X < 0 Then
+            Me.Location = New Point(0, 0)
+            Me.CenterToScreen()
+        End If
+    End Sub
+
+    Private Sub pnlEncoders_Click(sender As Object, e As EventArgs) Handles pnlEncoders.Click
+
+    End Sub
+
+    Private Sub OnPrimaryActionClicked(sender As Object, e As EventArgs)
+        CopySelectedEncoder()
+    End Sub
+
+    Private Sub OnSecondActionClicked(sender As Object, e As EventArgs)
+        AddEncoder()
+    End Sub
+
+    Private Sub OnThirdActionClicked(sender As Object, e As EventArgs)
+        DeleteEncoder()
+    End Sub
+
+    Private Sub OnFourthActionClicked(sender As Object, e As EventArgs)
+        EditSelectedEncoder()
+    End Sub
+
+    Private Sub OnStreamStopped(sender As Object, e As EventArgs)
+        SetEncodersActive(False)
+    End Sub
+
+    Private Sub OnFifthActionClicked(sender As Object, e As EventArgs)
+        StopAllEncoders()
+    End Sub
+
+    Private Sub ToggleLogWindow(sender As Object, e As EventArgs)
+        If My.Forms.frmLog.Visible = True Then
+            My.Forms.frmLog.Focus()
+        Else
+            My.Forms.frmLog.Show(Me)
+        End If
+    End Sub
+
+    Private Sub OnSixthActionClicked(sender As Object, e As EventArgs)
+        ApplySettings()
+    End Sub
+
+    Private Sub HideAndDisposeTray(sender As Object, e As EventArgs)
+        frmTransparencyForm.Visible = False
+        frmTransparencyForm.Dispose()
+    End Sub
+
+    Private Sub OnClientConnected(sender As Object, e As InternetServer.ConnectEventArgs)
+        On Error Resume Next
+        SetClientOption(e.Handle, 1, 0)
+    End Sub
+
+End Class
