@@ -12,12 +12,12 @@ Public Class DataAccess
     Public ConnectionString As String
     Public ConnectionString2 As String
     Public InfoMessage As New List(Of String)
-    Public SQLDatabase As String = CStr(AppHelpers.GetSetting("Settings", "SQLDatabase", "lorrerio_standard"))
-    Public SQLServer As String = CStr(AppHelpers.GetSetting("Settings", "SQLServer", "localhost\p1sqlexpress"))
+    Public SQLDatabase As String = CStr(AppHelpers.ReadSetting("Settings", "SQLDatabase", "lorrerio_standard"))
+    Public SQLServer As String = CStr(AppHelpers.ReadSetting("Settings", "SQLServer", "localhost\p1sqlexpress"))
 
     Public Sub SetMonitorSetting(ByVal Setting As String, ByVal Value As String, ByVal MultiStation As Integer)
         ' Errors are trapped only outside debug mode, so in debug they reach the debugger.
-        If Not AppHelpers.InDebugMode() Then
+        If Not AppHelpers.IsDebugMode() Then
             On Error GoTo PROC_ERR
         End If
 
@@ -38,7 +38,7 @@ Public Class DataAccess
         End Using
 
 PROC_ERR:
-        AppHelpers.HandleError(MethodBase.GetCurrentMethod().DeclaringType.Name & " (" & MethodBase.GetCurrentMethod().Name & ")", False, "", False)
+        AppHelpers.LogError(MethodBase.GetCurrentMethod().DeclaringType.Name & " (" & MethodBase.GetCurrentMethod().Name & ")", False, "", False)
     End Sub
 
     ' ------------------------------------------------------------------------------------------
@@ -209,7 +209,7 @@ PROC_ERR:
     End Function
 
     Public Function DoesTableExist(ByVal TableName As String) As Boolean
-        If Not AppHelpers.InDebugMode() Then
+        If Not AppHelpers.IsDebugMode() Then
             On Error GoTo PROC_ERR
         End If
 
@@ -224,7 +224,7 @@ PROC_ERR:
         End Using
 
 PROC_ERR:
-        AppHelpers.HandleError(MethodBase.GetCurrentMethod().DeclaringType.Name & " (" & MethodBase.GetCurrentMethod().Name & ")", False, "", False)
+        AppHelpers.LogError(MethodBase.GetCurrentMethod().DeclaringType.Name & " (" & MethodBase.GetCurrentMethod().Name & ")", False, "", False)
     End Function
 
     Public Function MultiStationAlter(Query As String) As String

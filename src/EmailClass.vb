@@ -73,41 +73,41 @@ Public Class EmailClass
     Private Sub LoadSMTPSettings()
 
         ' check for SMTP email
-        If AppHost.SettingsStore.GetSetting("Settings", "EmailType", 0) = 0 Then
+        If AppHost.AppHelpers.ReadSetting("Settings", "EmailType", 0) = 0 Then
             UseSMTP = True
         Else
             UseSMTP = False
         End If
 
         ' EmailTo2 is read in both modes but only the database path uses it.
-        EmailRecipientsTo2 = AppHost.SettingsStore.GetSetting("Settings", "EmailTo2", "")
+        EmailRecipientsTo2 = AppHost.AppHelpers.ReadSetting("Settings", "EmailTo2", "")
 
         If UseSMTP Then
 
-            mstrEmailServer = AppHost.SettingsStore.GetSetting("Settings", "EmailServer", "").Trim
+            mstrEmailServer = AppHost.AppHelpers.ReadSetting("Settings", "EmailServer", "").Trim
             ' The port is kept as text and converted with CInt for every recipient in SendEmail,
             ' so a non-numeric value throws there.
-            mstrSMTPPort = AppHost.SettingsStore.GetSetting("Settings", "EmailSMTPPort", 25).Trim
-            mstrEmailUsername = AppHost.SettingsStore.GetSetting("Settings", "EmailUsername", "").Trim
-            mstrEmailFromAddress = AppHost.SettingsStore.GetSetting("Settings", "EmailFromEmail", "").Trim
-            mstrEmailFromName = AppHost.SettingsStore.GetSetting("Settings", "EmailFrom", "LorreRio LiveStream").Trim ' dont want a blank from name
+            mstrSMTPPort = AppHost.AppHelpers.ReadSetting("Settings", "EmailSMTPPort", 25).Trim
+            mstrEmailUsername = AppHost.AppHelpers.ReadSetting("Settings", "EmailUsername", "").Trim
+            mstrEmailFromAddress = AppHost.AppHelpers.ReadSetting("Settings", "EmailFromEmail", "").Trim
+            mstrEmailFromName = AppHost.AppHelpers.ReadSetting("Settings", "EmailFrom", "LorreRio LiveStream").Trim ' dont want a blank from name
             ' The stored password is encrypted. It is decrypted here and held in memory for the
             ' SMTP login.
-            mstrEmailPassword = (AppHost.SettingsStore.GetSetting("Settings", "EmailPassword", "").Trim).ToString.Decrypt("Password")
-            mblnEmailSSL = CBool(AppHost.SettingsStore.GetSetting("Settings", "EmailSSL", False))
-            EmailRecipientsTo = AppHost.SettingsStore.GetSetting("Settings", "EmailTo", "")
+            mstrEmailPassword = (AppHost.AppHelpers.ReadSetting("Settings", "EmailPassword", "").Trim).ToString.Decrypt("Password")
+            mblnEmailSSL = CBool(AppHost.AppHelpers.ReadSetting("Settings", "EmailSSL", False))
+            EmailRecipientsTo = AppHost.AppHelpers.ReadSetting("Settings", "EmailTo", "")
             ' SMTP login is always attempted, even with an empty username.
             mblnEmailAuth = True
         Else
             ' 20170317 - API
-            mstrApiServer = AppHost.SettingsStore.GetSetting("Settings", "ApiServer", "")
-            mstrApiUserName = AppHost.SettingsStore.GetSetting("Settings", "ApiUser", "")
-            mstrApiPassword = (AppHost.SettingsStore.GetSetting("Settings", "ApiPassword", "").ToString.Trim).Decrypt("Password")
+            mstrApiServer = AppHost.AppHelpers.ReadSetting("Settings", "ApiServer", "")
+            mstrApiUserName = AppHost.AppHelpers.ReadSetting("Settings", "ApiUser", "")
+            mstrApiPassword = (AppHost.AppHelpers.ReadSetting("Settings", "ApiPassword", "").ToString.Trim).Decrypt("Password")
 
         End If
 
         ' Selects which station's rows DataAccess reads and writes.
-        mlngMultiStation = CInt(AppHost.SettingsStore.GetSetting("Settings", "MultiStation", 0))
+        mlngMultiStation = CInt(AppHost.AppHelpers.ReadSetting("Settings", "MultiStation", 0))
 
     End Sub
 
@@ -344,7 +344,7 @@ Public Class EmailClass
 
 GetDBSetting_Exit:
         On Error GoTo 0
-        AppHost.SettingsStore.ErrorLogger(Reflection.MethodBase.GetCurrentMethod().DeclaringType.Name & " (" & Reflection.MethodBase.GetCurrentMethod().Name & ")", False, "", False)
+        AppHost.AppHelpers.LogError(Reflection.MethodBase.GetCurrentMethod().DeclaringType.Name & " (" & Reflection.MethodBase.GetCurrentMethod().Name & ")", False, "", False)
         Return sSetting
 
 GetDBSetting_Error:
@@ -396,7 +396,7 @@ GetDBSetting_Error:
                 thisMessage = thisMessage.Replace("%STATION2%", strStationMulti)
                 thisMessage = thisMessage.Replace("%PC%", My.Computer.Name.ToUpper)
                 thisMessage = thisMessage.Replace("%TIME%", System.DateTime.Now.ToString.DisplayFormat2)
-                thisMessage = thisMessage.Replace("%META%", AppHost.SettingsStore.g_StatusMessage)
+                thisMessage = thisMessage.Replace("%META%", AppHost.AppHelpers.CurrentTitle)
                 thisMessage = thisMessage.Replace("%FOOTER%", strFooter)
                 EmailBody = EmailBody & thisMessage
 
@@ -408,7 +408,7 @@ GetDBSetting_Error:
                 thisMessage = thisMessage.Replace("%STATION2%", strStationMulti)
                 thisMessage = thisMessage.Replace("%PC%", My.Computer.Name.ToUpper)
                 thisMessage = thisMessage.Replace("%TIME%", System.DateTime.Now.ToString.DisplayFormat2)
-                thisMessage = thisMessage.Replace("%META%", AppHost.SettingsStore.g_StatusMessage)
+                thisMessage = thisMessage.Replace("%META%", AppHost.AppHelpers.CurrentTitle)
                 thisMessage = thisMessage.Replace("%FOOTER%", strFooter)
                 EmailBody = EmailBody & thisMessage
 

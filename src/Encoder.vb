@@ -1414,7 +1414,7 @@ Catch_Exception:
             Catch ex As Exception
                 ' Any failure zeroes the current count, but the peak keeps whatever was parsed
                 ' before the failure.
-                AppHelpers.PrintToLog("Stats Error: " & ex.Message, True, False)
+                AppHelpers.WriteLog("Stats Error: " & ex.Message, True, False)
                 CurrentListeners = 0
             End Try
         End If

@@ -50,7 +50,7 @@ Partial Public Class frmMainNew
         fileName = AppHelpers.ApplyDateToFileName(fileName, AppHelpers.ReadSetting("Settings", "EmergencyFileDateAdd", "0"), AppHelpers.ReadSetting("Settings", "EmergencyFileDateAddInterval", "0"))
         Dim EmergencyFile As String = fileName
         Dim paramFixedFileName As Integer = 0
-        fileName = AppHelpers.ResolveFileName(EmergencyFile, paramFixedFileName, AppHelpers.ReadSetting("Settings", "EmergencyFileDateAdd", "0"), AppHelpers.ReadSetting("Settings", "EmergencyFileDateAddInterval", "0"))
+        fileName = AppHelpers.ApplyDateToFileName(EmergencyFile, AppHelpers.ReadSetting("Settings", "EmergencyFileDateAdd", "0"), AppHelpers.ReadSetting("Settings", "EmergencyFileDateAddInterval", "0"))
         If IO.File.Exists(fileName) Then
             ' -1 selects the system default device in BASS.
             Dim paramPlayDevice As Integer = AppHelpers.ReadSetting("Settings", "PlayDevice", -1)
@@ -284,7 +284,7 @@ Partial Public Class frmMainNew
             .OnSilenceEmail = AppHelpers.ReadSetting("Settings", "EmailSilence", 0)
             ' Silence detection runs if either silence action is enabled.
             .SilenceDetection = CBool(AppHelpers.ReadSetting("Settings", "OnSilenceEmergencyFile", 0)) Or CBool(AppHelpers.ReadSetting("Settings", "EmailSilence", 0))
-            AppHelpers.ShowStatus("Monitoring Audio Devices", True, True)
+            AppHelpers.WriteLog("Monitoring Audio Devices", True, True)
         End With
 Err1:   AppHelpers.LogError(System.Reflection.MethodBase.GetCurrentMethod().DeclaringType.Name + " (" + System.Reflection.MethodBase.GetCurrentMethod().Name + ")", False, "", False)
     End Sub
@@ -333,7 +333,7 @@ Err1:   AppHelpers.LogError(System.Reflection.MethodBase.GetCurrentMethod().Decl
         settings.Indent = True
         ' Instances after the first get their own file. Instance 3 writes "3_encoders.xml", and
         ' instance 1 writes "encoders.xml".
-        Dim writer As XmlWriter = XmlWriter.Create(AppHelpers.GetDataFolder("Encoders") & "\" & If(AppHelpers.InstanceNumber > 1, AppHelpers.InstanceNumber & "_", "") & "encoders.xml", settings)
+        Dim writer As XmlWriter = XmlWriter.Create(AppHelpers.ModuleSetting("Encoders") & "\" & If(AppHelpers.ProfileNumber > 1, AppHelpers.ProfileNumber & "_", "") & "encoders.xml", settings)
         With writer
             .WriteStartDocument()
             .WriteComment("XML Database.")

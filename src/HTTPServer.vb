@@ -20,11 +20,11 @@ Public Class HTTPServer
 
     Public Sub StartServer()
 
-        Dim strPath As String = AppHost.AppHelpers.GetWebFolder("HttpServer")
+        Dim strPath As String = AppHost.AppHelpers.ModuleSetting("HttpServer")
         With httpServer
             .ServerName = "localhost"
             .ServerAddress = "0.0.0.0"
-            .ServerPort = CInt(AppHost.AppHelpers.READ("Settings", "MetaCapturePort", "8083"))
+            .ServerPort = CInt(AppHost.AppHelpers.ReadSetting("Settings", "MetaCapturePort", "8083"))
             .Identity = "LorreRio LiveStream"
             .Directory = strPath
             .MaxClients = 100
@@ -38,9 +38,9 @@ Public Class HTTPServer
             .HiddenFiles = False
             .CacheTime = 0
             If .Start() = False Then
-                AppHost.AppHelpers.WriteToLog("HTTP Server: Couldn't start", True, False)
+                AppHost.AppHelpers.WriteLog("HTTP Server: Couldn't start", True, False)
             Else
-                AppHost.AppHelpers.WriteToLog("HTTP Server: Started", False, False)
+                AppHost.AppHelpers.WriteLog("HTTP Server: Started", False, False)
             End If
         End With
 
@@ -51,7 +51,7 @@ Public Class HTTPServer
         With httpServer
             If (httpServer.IsActive) Then
                 If (httpServer.Stop()) Then
-                    AppHost.AppHelpers.WriteToLog("HTTP Server: Stopped", True, False)
+                    AppHost.AppHelpers.WriteLog("HTTP Server: Stopped", True, False)
                     httpServer.Reset()
                 End If
             End If
@@ -72,7 +72,7 @@ Public Class HTTPServer
         httpServer.SendResponse(ID, 200, "OK (" & Now & ")")
 
 Error_Handler:
-        AppHost.AppHelpers.HandleError(System.Reflection.MethodBase.GetCurrentMethod().DeclaringType.Name & " (" & System.Reflection.MethodBase.GetCurrentMethod().Name & ")", False, "", False)
+        AppHost.AppHelpers.LogError(System.Reflection.MethodBase.GetCurrentMethod().DeclaringType.Name & " (" & System.Reflection.MethodBase.GetCurrentMethod().Name & ")", False, "", False)
 
     End Sub
 
@@ -83,7 +83,7 @@ Error_Handler:
         httpServer.SendResponse(ClientID, 200, "FAIL (" & FailCode & ") (" & Now & ")")
 
 Error_Handler:
-        AppHost.AppHelpers.HandleError(System.Reflection.MethodBase.GetCurrentMethod().DeclaringType.Name & " (" & System.Reflection.MethodBase.GetCurrentMethod().Name & ")", False, "", False)
+        AppHost.AppHelpers.LogError(System.Reflection.MethodBase.GetCurrentMethod().DeclaringType.Name & " (" & System.Reflection.MethodBase.GetCurrentMethod().Name & ")", False, "", False)
 
     End Sub
 

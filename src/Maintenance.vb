@@ -1,3 +1,4 @@
+Imports AppHost
 Imports System.ComponentModel
 
 Public Class Maintenance
@@ -17,15 +18,15 @@ Public Class Maintenance
     Private Sub Maintenance_doWork(sender As Object, e As System.ComponentModel.DoWorkEventArgs)
         On Error Resume Next
         BGW_Maintenance.ReportProgress(0)
-        ClearFiles(Application.StartupPath & "\Logs-LiveStream", "*.txt")
+        ClearFiles(Application.StartupPath & "\Logs-LiveStream", "*.log")
         ' Audio cleanup runs only when enabled. A missing setting counts as enabled, and the
         ' default age is 42 days.
-        If GetRegistryValue("Settings", "LogDaysDelete", True) = True Then
-            ClearFiles(GetRegistryValue("Settings", "LogPath", ""), "*.mp3", GetRegistryValue("Settings", "LogDaysDeleteValue", 42))
-            ClearFiles(GetRegistryValue("Settings", "LogPath", ""), "*.m4a", GetRegistryValue("Settings", "LogDaysDeleteValue", 42))
-            ClearFiles(GetRegistryValue("Settings", "LogPath", ""), "*.ogg", GetRegistryValue("Settings", "LogDaysDeleteValue", 42))
-            ClearFiles(GetRegistryValue("Settings", "LogPath", ""), "*.opus", GetRegistryValue("Settings", "LogDaysDeleteValue", 42))
-            ClearFiles(GetRegistryValue("Settings", "LogPath", ""), "*.wav", GetRegistryValue("Settings", "LogDaysDeleteValue", 42))
+        If ReadSetting("Settings", "LogDaysDelete", True) = True Then
+            ClearFiles(ReadSetting("Settings", "LogPath", ""), "*.mp3", ReadSetting("Settings", "LogDaysDeleteValue", 42))
+            ClearFiles(ReadSetting("Settings", "LogPath", ""), "*.m4a", ReadSetting("Settings", "LogDaysDeleteValue", 42))
+            ClearFiles(ReadSetting("Settings", "LogPath", ""), "*.ogg", ReadSetting("Settings", "LogDaysDeleteValue", 42))
+            ClearFiles(ReadSetting("Settings", "LogPath", ""), "*.opus", ReadSetting("Settings", "LogDaysDeleteValue", 42))
+            ClearFiles(ReadSetting("Settings", "LogPath", ""), "*.wav", ReadSetting("Settings", "LogDaysDeleteValue", 42))
         End If
     End Sub
     Private Sub Maintenance_changed(sender As Object, e As System.ComponentModel.ProgressChangedEventArgs)

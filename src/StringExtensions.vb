@@ -22,7 +22,7 @@ Public Module StringExtensions
 
     <System.Runtime.CompilerServices.Extension()>
     Public Function CaseTitle(ByVal [String] As String) As String
-        Return Globalization.CultureInfo.CurrentCulture.TextInfo.ToTitleCase([String].ToLower)
+        Return System.Globalization.CultureInfo.CurrentCulture.TextInfo.ToTitleCase([String].ToLower)
     End Function
 
     <System.Runtime.CompilerServices.Extension()>

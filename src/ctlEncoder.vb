@@ -147,7 +147,7 @@ Public Class ctlEncoder
 
             End If
         Catch ex As Exception
-            AppHelpers.Log(MethodBase.GetCurrentMethod().DeclaringType.Name & " (" & System.Reflection.MethodBase.GetCurrentMethod().Name & ")", False, "", False)
+            AppHelpers.LogError(MethodBase.GetCurrentMethod().DeclaringType.Name & " (" & System.Reflection.MethodBase.GetCurrentMethod().Name & ")", False, "", False)
         End Try
     End Sub
 
@@ -189,7 +189,7 @@ Public Class ctlEncoder
             e.Graphics.DrawLine(New Pen(ColorTranslator.FromHtml("#282828"), 1), New Point(0, Me.Height - 1), New Point(Me.Width, Me.Height - 1))
 
         Catch ex As Exception
-            AppHelpers.Log(MethodBase.GetCurrentMethod().DeclaringType.Name & " (" & System.Reflection.MethodBase.GetCurrentMethod().Name & ")", False, "", False)
+            AppHelpers.LogError(MethodBase.GetCurrentMethod().DeclaringType.Name & " (" & System.Reflection.MethodBase.GetCurrentMethod().Name & ")", False, "", False)
         End Try
     End Sub
 
@@ -205,7 +205,7 @@ Public Class ctlEncoder
             ' A mixer channel of 0 is treated as a faulty audio device, and the switch is forced
             ' back off.
             If AppHelpers.MixerChannel = 0 Then
-                AppHelpers.Message("Cannot start encoder '" & _Description & "' as there is en error with the selected audio device.", True, True)
+                AppHelpers.WriteLog("Cannot start encoder '" & _Description & "' as there is en error with the selected audio device.", True, True)
                 sender.ison = False
             Else
 
@@ -245,7 +245,7 @@ Public Class ctlEncoder
 
             Active = sender.ison
         Catch ex As Exception
-            AppHelpers.Log(MethodBase.GetCurrentMethod().DeclaringType.Name & " (" & System.Reflection.MethodBase.GetCurrentMethod().Name & ")", False, "", False)
+            AppHelpers.LogError(MethodBase.GetCurrentMethod().DeclaringType.Name & " (" & System.Reflection.MethodBase.GetCurrentMethod().Name & ")", False, "", False)
         End Try
 
     End Sub
@@ -289,7 +289,7 @@ Public Class ctlEncoder
         Try
             Encoder.Dispose()
         Catch ex As Exception
-            AppHelpers.Log(MethodBase.GetCurrentMethod().DeclaringType.Name & " (" & System.Reflection.MethodBase.GetCurrentMethod().Name & ")", False, "", False)
+            AppHelpers.LogError(MethodBase.GetCurrentMethod().DeclaringType.Name & " (" & System.Reflection.MethodBase.GetCurrentMethod().Name & ")", False, "", False)
         End Try
     End Sub
     Private Sub ctlEncoder_DoubleClick(sender As Object, e As EventArgs) Handles Me.DoubleClick
@@ -321,7 +321,7 @@ Public Class ctlEncoder
                 PeakListeners.Text = Stats.PeakListeners
             End If
         Catch ex As Exception
-            AppHelpers.Log(MethodBase.GetCurrentMethod().DeclaringType.Name & " (" & System.Reflection.MethodBase.GetCurrentMethod().Name & ")", False, "", False)
+            AppHelpers.LogError(MethodBase.GetCurrentMethod().DeclaringType.Name & " (" & System.Reflection.MethodBase.GetCurrentMethod().Name & ")", False, "", False)
         End Try
 
     End Sub
@@ -349,7 +349,7 @@ Public Class ctlEncoder
         If Threading.Thread.CurrentThread.Name = "" Then
             IconBackgroundWorker.ReportProgress(10, Message)
         Else
-            AppHelpers.Message(Message, True, True)
+            AppHelpers.WriteLog(Message, True, True)
         End If
     End Sub
 
@@ -370,14 +370,14 @@ Public Class ctlEncoder
 
             ' If the thread has responded to the cancellation, drop out.
         Catch ex As Exception
-            AppHelpers.Log(MethodBase.GetCurrentMethod().DeclaringType.Name & " (" & System.Reflection.MethodBase.GetCurrentMethod().Name & ")", False, "", False)
+            AppHelpers.LogError(MethodBase.GetCurrentMethod().DeclaringType.Name & " (" & System.Reflection.MethodBase.GetCurrentMethod().Name & ")", False, "", False)
         End Try
     End Sub
 
     Private Sub IconBackgroundWorker_ProgressChanged(sender As Object, e As System.ComponentModel.ProgressChangedEventArgs) _
         Handles IconBackgroundWorker.ProgressChanged
 
-        AppHelpers.Message(e.UserState, True, True)
+        AppHelpers.WriteLog(e.UserState, True, True)
 
     End Sub
 

@@ -90,11 +90,11 @@ Partial Public Class frmEncoder
 
         ' A saved index is applied only if it is below the item count. For example, a saved "3"
         ' with two channels leaves the selection unchanged, and non-numeric text reads as 0.
-        If Val(AppHost.SettingsStore.GetString("Settings", "Channel1", "0")) < cboLeft.Properties.Items.Count Then
-            cboLeft.SelectedIndex = CInt(Val(AppHost.SettingsStore.GetString("Settings", "Channel1", "")))
+        If Val(AppHost.AppHelpers.ReadSetting("Settings", "ASIOChannel1", "0")) < cboLeft.Properties.Items.Count Then
+            cboLeft.SelectedIndex = CInt(Val(AppHost.AppHelpers.ReadSetting("Settings", "ASIOChannel1", "")))
         End If
-        If Val(AppHost.SettingsStore.GetString("Settings", "Channel2", "0")) < cboRight.Properties.Items.Count Then
-            cboRight.SelectedIndex = CInt(Val(AppHost.SettingsStore.GetString("Settings", "Channel2", "")))
+        If Val(AppHost.AppHelpers.ReadSetting("Settings", "ASIOChannel2", "0")) < cboRight.Properties.Items.Count Then
+            cboRight.SelectedIndex = CInt(Val(AppHost.AppHelpers.ReadSetting("Settings", "ASIOChannel2", "")))
         End If
         If cboDevices.Properties.Items.Count >= -1 Then cboDevices.SelectedIndex = 0
 

@@ -1,4 +1,4 @@
-Imports GaltaVia.AppHost
+Imports AppHost
 Partial Public Class frmEncoder
     Inherits DevExpress.XtraEditors.XtraForm
 
@@ -28,11 +28,11 @@ Partial Public Class frmEncoder
         ' caller's encoder.
         Dim E As Encoder = MyEncoder
 
-        txtStreamURL.Text = SettingsStore.RemoveProtoAndPath(E.StreamURL)
+        txtStreamURL.Text = AppHelpers.RemoveProtoAndPath(E.StreamURL)
         ' Val gives 0 for an empty or non-numeric port, and the stats port below is then given a
         ' default.
-        spnPort.Value = Val(SettingsStore.GetPort(E.StreamURL))
-        txtSID.Text = SettingsStore.GetSID(E.StreamURL, E.ServerType)
+        spnPort.Value = Val(AppHelpers.GetIPPort(E.StreamURL))
+        txtSID.Text = AppHelpers.GetDIR(E.StreamURL, E.ServerType)
         txtUsername.Text = E.Username
         txtPassword.Text = E.Password
         txtTitle.Text = E.Name
@@ -66,9 +66,9 @@ Partial Public Class frmEncoder
         spnDelayMetaData.Value = E.DelayMetaMS
         rdoStats.SelectedIndex = E.StatsType
         cboStatServerType.SelectedIndex = E.StatsServerType
-        txtStatServer.Text = SettingsStore.RemoveProtoAndPath(E.StatsStreamURL)
-        spnStatPort.Value = Val(SettingsStore.GetPort(E.StatsStreamURL))
-        txtStatSID.Text = SettingsStore.GetStatsSID(E.StatsStreamURL, E.StatsServerType)
+        txtStatServer.Text = AppHelpers.RemoveProtoAndPath(E.StatsStreamURL)
+        spnStatPort.Value = Val(AppHelpers.GetIPPort(E.StatsStreamURL))
+        txtStatSID.Text = AppHelpers.GetDIR(E.StatsStreamURL, E.StatsServerType)
         txtStatPassword.Text = E.StatsPassword
 
         ' A stats URL with no usable port falls back to 8000 instead of showing 0.

@@ -24,7 +24,7 @@ Public Class frmLog
 
         Exit Sub
 ErrHandler:
-        AppHelpers.WriteErrorToLog(System.Reflection.MethodBase.GetCurrentMethod().DeclaringType.Name & " (" & System.Reflection.MethodBase.GetCurrentMethod().Name & ")", False, "", False)
+        AppHelpers.LogError(System.Reflection.MethodBase.GetCurrentMethod().DeclaringType.Name & " (" & System.Reflection.MethodBase.GetCurrentMethod().Name & ")", False, "", False)
     End Sub
 
     Public Sub InvokeUpdateLogWindow(ByVal sPos As Integer, ByVal sText As String)
@@ -46,13 +46,13 @@ ErrHandler:
                                   End Sub))
         Exit Sub
 ErrHandler:
-        AppHelpers.WriteErrorToLog(System.Reflection.MethodBase.GetCurrentMethod().DeclaringType.Name & " (" & System.Reflection.MethodBase.GetCurrentMethod().Name & ")", False, "", False)
+        AppHelpers.LogError(System.Reflection.MethodBase.GetCurrentMethod().DeclaringType.Name & " (" & System.Reflection.MethodBase.GetCurrentMethod().Name & ")", False, "", False)
     End Sub
 
 
     Private Sub frmLog_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         AppHelpers.LoadFormPos(Me)
-        Me.tglFollowLog.IsOn = CBool(AppHelpers.GetSetting("Settings", "FollowLog", False))
+        Me.tglFollowLog.IsOn = CBool(AppHelpers.ReadSetting("Settings", "FollowLog", False))
     End Sub
 
     Private Sub frmLog_FormClosed(sender As Object, e As FormClosedEventArgs) Handles MyBase.FormClosed

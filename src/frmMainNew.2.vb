@@ -20,7 +20,7 @@ Partial Public Class frmMainNew
 
         ' Read before the dialog opens, so the value can be compared after saving to tell whether
         ' the log split setting was changed.
-        Dim UseSplit As Integer = CInt(AppHelpers.GetSetting("Settings", "LoggingSplit", 60))
+        Dim UseSplit As Integer = CInt(AppHelpers.ReadSetting("Settings", "LoggingSplit", 60))
 
         frmSettings.ShowDialog(Me)
 
@@ -111,7 +111,7 @@ Partial Public Class frmMainNew
 
                 MainEncoder.LogPath = frmSettings.txtLogPath.Text
                 MainEncoder.LogToFileType = CType(frmSettings.cboLogAs.SelectedIndex, Encoder._LogAs)
-                MainEncoder.LogSchedule = CType(AppHelpers.GetScheduleArray(frmSettings.WeekdayGrid1(Nothing, False)), Boolean(,))
+                MainEncoder.LogSchedule = CType(AppHelpers.ParseLogSchedule(frmSettings.WeekdayGrid1.HoursString(Nothing, False)), Boolean(,))
                 MainEncoder.LogBitrate = CInt(Val(frmSettings.cboBitrate.Text))
                 MainEncoder.LogFrequency = CInt(Val(frmSettings.cboFrequency.Text))
                 MainEncoder.LogBits = CInt(Val(frmSettings.cboBits.Text))
@@ -119,13 +119,13 @@ Partial Public Class frmMainNew
                 MainEncoder.LogChannels = frmSettings.cboChannels.SelectedIndex + 1
                 _logNoProcessing = frmSettings.chkLogNoProcessing.Checked
 
-                If Not tmrSplit.Enabled Then
+                If Not tmrLog.Enabled Then
                     StartLogSplitTimer()
-                ElseIf _encoderHandle = 0 Or UseSplit <> CInt(AppHelpers.GetSetting("Settings", "LoggingSplit", 60)) Then
+                ElseIf _encoderHandle = 0 Or UseSplit <> CInt(AppHelpers.ReadSetting("Settings", "LoggingSplit", 60)) Then
                     StartLogSplitTimer()
                 End If
 
-            ElseIf tmrSplit.Enabled Then
+            ElseIf tmrLog.Enabled Then
 
                 StopLogging()
 
@@ -210,18 +210,18 @@ PROC_ERR:
 
     Private Sub StartLogSplitTimer()
 
-        _deviceIndex = CInt(AppHelpers.GetSetting("Settings", "LoggingSplit", 60))
+        _deviceIndex = CInt(AppHelpers.ReadSetting("Settings", "LoggingSplit", 60))
         _forceTimerTick = True
 
         ' A short interval makes the first tick come almost at once after starting.
-        Me.tmrSplit.Interval = 25
-        Me.tmrSplit.Start()
+        Me.tmrLog.Interval = 25
+        Me.tmrLog.Start()
 
     End Sub
 
     Private Sub StopLogging()
 
-        Me.tmrSplit.Stop()
+        Me.tmrLog.Stop()
 
         ' Set after the timer stops, so a failing BASS call does not prevent the remaining handles
         ' from being released.
@@ -260,7 +260,7 @@ PROC_ERR:
 
     Private Sub UpdateOutputMonitor()
 
-        If Val(AppHelpers.GetSetting("Settings", "OutputMonitorEnable", 0)) = 0 Then
+        If Val(AppHelpers.ReadSetting("Settings", "OutputMonitorEnable", 0)) = 0 Then
             StopOutputMonitor()
         Else
             StartOutputMonitor()
@@ -274,7 +274,7 @@ PROC_ERR:
         StopOutputMonitor()
 
         'Loop through the Bass output devices to find the output monitor device
-        Dim OutputMonitorDevice As String = CStr(AppHelpers.GetSetting("Settings", "OutputMonitor", ""))
+        Dim OutputMonitorDevice As String = CStr(AppHelpers.ReadSetting("Settings", "OutputMonitor", ""))
         ' Starts at 1 because BASS device 0 is the no-sound device. The saved setting is compared
         ' with each device's ToString text.
         For i As Integer = 1 To Bass.BASS_GetDeviceCount - 1

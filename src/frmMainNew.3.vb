@@ -9,7 +9,7 @@ Partial Public Class frmMainNew
 
     Private Sub StartLogging(Optional e As Boolean = False)
 
-        If Not AppHelpers.NeedToRun() Then
+        If Not AppHelpers.IsDebugMode() Then
             ' The error handler is installed only when NeedToRun is false; otherwise errors
             ' propagate to the caller.
             On Error GoTo ErrorHandler
@@ -20,14 +20,14 @@ Partial Public Class frmMainNew
 
         ' Trimming the trailing backslash means "D:\Logs" and "D:\Logs\" both give a single
         ' separator before the timestamp.
-        Dim logFilename As String = AppHelpers.GetSetting("Settings", "LogPath", "").ToString.TrimEnd("\"c) & "\" & Now.ToString("yyyyMMdd-HHmmss")
+        Dim logFilename As String = AppHelpers.ReadSetting("Settings", "LogPath", "").ToString.TrimEnd("\"c) & "\" & Now.ToString("yyyyMMdd-HHmmss")
 
         If AppHelpers.MixerChannel = Nothing Then
-            AppHelpers.LogMessage("TheMixerChan is 0 so logging file will be blank", True, False)
+            AppHelpers.WriteLog("TheMixerChan is 0 so logging file will be blank", True, False)
         End If
 
         If AppHelpers.MixerChannelNoDsp = Nothing Then
-            AppHelpers.LogMessage("TheMixerChanNoDSP is 0 so logging file will be blank", True, False)
+            AppHelpers.WriteLog("TheMixerChanNoDSP is 0 so logging file will be blank", True, False)
         End If
 
         If _logNoProcessing Then
@@ -38,10 +38,10 @@ Partial Public Class frmMainNew
             _mainStreamHandle = BassMix.BASS_Split_StreamCreate(AppHelpers.MixerChannel, BASSFlag.BASS_STREAM_DECODE, Nothing)
         End If
 
-        Dim logBitrate As Integer = Val(AppHelpers.GetSetting("Settings", "LogBitrate", 128))
-        Dim logFrequency As Integer = Val(AppHelpers.GetSetting("Settings", "LogFrequency", 44100))
-        Dim logBits As Integer = Val(AppHelpers.GetSetting("Settings", "LogBits", 16))
-        Dim logChans As Integer = Val(AppHelpers.GetSetting("Settings", "LogChannels", 2))
+        Dim logBitrate As Integer = Val(AppHelpers.ReadSetting("Settings", "LogBitrate", 128))
+        Dim logFrequency As Integer = Val(AppHelpers.ReadSetting("Settings", "LogFrequency", 44100))
+        Dim logBits As Integer = Val(AppHelpers.ReadSetting("Settings", "LogBits", 16))
+        Dim logChans As Integer = Val(AppHelpers.ReadSetting("Settings", "LogChannels", 2))
 
         Dim LogSchedule(6, 23) As Boolean
         Dim chanCnt As Integer = 2
@@ -59,7 +59,7 @@ Partial Public Class frmMainNew
         Bass.BASS_ChannelPlay(_mixerChannelHandle, False)
 
         ' The JSON replaces the 7 x 24 array declared above, indexed as day row by hour column.
-        LogSchedule = AppHelpers.FromJson(AppHelpers.GetSetting("Settings", "LogSchedule", My.Settings.LogSchedule))
+        LogSchedule = AppHelpers.ParseLogSchedule(AppHelpers.ReadSetting("Settings", "LogSchedule", My.Settings.LogSchedule))
 
         Dim dayVal As Integer = 0
 
@@ -89,7 +89,7 @@ Partial Public Class frmMainNew
             _lastPollTime = Now
 
             ' File type codes are not in menu order: 0 MP3, 1 M4A, 2 Ogg, 3 Opus, 4 WAV.
-            Select Case AppHelpers.GetSetting("Settings", "LogToFileType", 0)
+            Select Case AppHelpers.ReadSetting("Settings", "LogToFileType", 0)
                 Case 0
 
                     Dim srate As String = ""
@@ -157,19 +157,19 @@ Partial Public Class frmMainNew
 ' This label is also reached on normal exit, so usage is logged on every call, not only after an
 ' error.
 ErrorHandler:
-        AppHelpers.LogInterfaceUsage(String.Concat(Reflection.MethodBase.GetCurrentMethod().DeclaringType.Name, " (", Reflection.MethodBase.GetCurrentMethod().Name, ")"), False, "", False)
+        AppHelpers.LogError(String.Concat(Reflection.MethodBase.GetCurrentMethod().DeclaringType.Name, " (", Reflection.MethodBase.GetCurrentMethod().Name, ")"), False, "", False)
     End Sub
 
     Private Sub SendSilenceEmail()
 
-        If Not AppHelpers.NeedToRun() Then
+        If Not AppHelpers.IsDebugMode() Then
             On Error GoTo ErrorHandler
         End If
 
-        If CBool(AppHelpers.GetSetting("Settings", "EmailSilence", False)) Then
+        If CBool(AppHelpers.ReadSetting("Settings", "EmailSilence", False)) Then
 
             Dim emails As New EmailClass With {
-                .EmailSubject = AppHelpers.GetSetting("Settings", "EmailSubjectSilence", "Silence Detected")
+                .EmailSubject = AppHelpers.ReadSetting("Settings", "EmailSubjectSilence", "Silence Detected")
             }
             emails.EmailType(EmailClass.EmailMessageType.SilenceDetected, "")
             emails.SendEmail()
@@ -177,20 +177,20 @@ ErrorHandler:
         End If
 
 ErrorHandler:
-        AppHelpers.LogInterfaceUsage(String.Concat(Reflection.MethodBase.GetCurrentMethod().DeclaringType.Name, " (", Reflection.MethodBase.GetCurrentMethod().Name, ")"), False, "", False)
+        AppHelpers.LogError(String.Concat(Reflection.MethodBase.GetCurrentMethod().DeclaringType.Name, " (", Reflection.MethodBase.GetCurrentMethod().Name, ")"), False, "", False)
     End Sub
 
     Private Sub SendAudioReturnedEmail()
 
-        If Not AppHelpers.NeedToRun() Then
+        If Not AppHelpers.IsDebugMode() Then
             On Error GoTo ErrorHandler
         End If
 
         ' Audio-returned alerts share the EmailSilence switch with silence alerts.
-        If CBool(AppHelpers.GetSetting("Settings", "EmailSilence", False)) Then
+        If CBool(AppHelpers.ReadSetting("Settings", "EmailSilence", False)) Then
 
             Dim emails As New EmailClass With {
-            .EmailSubject = AppHelpers.GetSetting("Settings", "EmailSubjectAudioReturned", "Audio Detected")
+            .EmailSubject = AppHelpers.ReadSetting("Settings", "EmailSubjectAudioReturned", "Audio Detected")
             }
             emails.EmailType(EmailClass.EmailMessageType.AudioReturned, "")
             emails.SendEmail()
@@ -198,7 +198,7 @@ ErrorHandler:
         End If
 
 ErrorHandler:
-        AppHelpers.LogInterfaceUsage(String.Concat(Reflection.MethodBase.GetCurrentMethod().DeclaringType.Name, " (", Reflection.MethodBase.GetCurrentMethod().Name, ")"), False, "", False)
+        AppHelpers.LogError(String.Concat(Reflection.MethodBase.GetCurrentMethod().DeclaringType.Name, " (", Reflection.MethodBase.GetCurrentMethod().Name, ")"), False, "", False)
     End Sub
 
     Sub ConvertSettings()
@@ -210,7 +210,7 @@ ErrorHandler:
         If My.Computer.FileSystem.DirectoryExists("C:\LorreRio\LiveStream") Then
             ' CLng turns the comparison numeric. A missing Version setting defaults below the
             ' threshold, so a fresh settings store with the old folder present still migrates.
-            If CLng(AppHelpers.GetSetting("Settings", "Version", "41020220901")) < "41120220901" Then
+            If CLng(AppHelpers.ReadSetting("Settings", "Version", "41020220901")) < "41120220901" Then
 
                 For Each f As String In System.IO.Directory.EnumerateFiles("C:\LorreRio\LiveStream", "*.xml")
                     ' Overwrite is False, so a file already in the destination is kept and the
@@ -226,7 +226,7 @@ ErrorHandler:
 
                     ' Records are separated by Chr(0) and fields by Chr(1). The list control only
                     ' holds parsed entries and is never shown.
-                    Dim setList() As String = AppHelpers.GetSetting("Settings", "DSPs", "").split(Chr(0))
+                    Dim setList() As String = AppHelpers.ReadSetting("Settings", "DSPs", "").split(Chr(0))
                     For Each d As String In setList
                         If d.Trim <> "" Then
                             Dim dd() As String = d.Split(Chr(1))
@@ -260,7 +260,7 @@ ErrorHandler:
                             DSPList = DSPList & checkDSPForm.Items(ii).CheckState & Chr(1) & dsp.ToString & Chr(1) & dsp.Filename.ToLower.Replace("c:\lorrerio\livestream\dsp\", "c:\lorrerio\modules\") & Chr(1) & dsp.Type & Chr(0)
                         End If
                     Next
-                    AppHelpers.SetSetting("Settings", "DSPs", DSPList)
+                    AppHelpers.SaveSetting("Settings", "DSPs", DSPList)
 
                 End Using
 
@@ -272,19 +272,19 @@ ErrorHandler:
 
         ' The running version is stored with its dots removed, so later runs compare against the
         ' threshold and skip the migration.
-        AppHelpers.SetSetting("Settings", "Version", AppHelpers.GetRunningVersion().Replace(".", ""))
+        AppHelpers.SaveSetting("Settings", "Version", AppHelpers.GetVersion().Replace(".", ""))
 
     End Sub
 
-    Private Sub HandleSilenceChanged(ByRef e As Encoder._Silence)
+    Private Sub HandleSilenceChanged(ByRef e As Encoder._Silence) Handles MainEncoder.SilenceEvent
 
-        If Not AppHelpers.NeedToRun() Then
+        If Not AppHelpers.IsDebugMode() Then
             On Error GoTo ErrorHandler
         End If
 
         ' The setting is checked again inside each send routine, so clearing it suppresses both
         ' alert types.
-        If CBool(AppHelpers.GetSetting("Settings", "EmailSilence", 0)) Then
+        If CBool(AppHelpers.ReadSetting("Settings", "EmailSilence", 0)) Then
 
             If e = Encoder._Silence.SilenceDetected Then
                 SendSilenceEmail()
@@ -295,12 +295,12 @@ ErrorHandler:
         End If
 
 ErrorHandler:
-        AppHelpers.LogInterfaceUsage(String.Concat(Reflection.MethodBase.GetCurrentMethod().DeclaringType.Name, " (", Reflection.MethodBase.GetCurrentMethod().Name, ")"), False, "", False)
+        AppHelpers.LogError(String.Concat(Reflection.MethodBase.GetCurrentMethod().DeclaringType.Name, " (", Reflection.MethodBase.GetCurrentMethod().Name, ")"), False, "", False)
     End Sub
 
     Private Sub SetEncodersActive(Optional e As Boolean = False)
 
-        If Not AppHelpers.NeedToRun() Then
+        If Not AppHelpers.IsDebugMode() Then
             On Error GoTo ErrorHandler
         End If
 
@@ -315,11 +315,11 @@ ErrorHandler:
         Next
         MainEncoder.EncodersRunning = CheckActiveEncoders()
 ErrorHandler:
-        AppHelpers.LogInterfaceUsage(String.Concat(Reflection.MethodBase.GetCurrentMethod().DeclaringType.Name, " (", Reflection.MethodBase.GetCurrentMethod().Name, ")"), False, "", False)
+        AppHelpers.LogError(String.Concat(Reflection.MethodBase.GetCurrentMethod().DeclaringType.Name, " (", Reflection.MethodBase.GetCurrentMethod().Name, ")"), False, "", False)
     End Sub
 
     Private Function CheckActiveEncoders() As Integer
-        If Not AppHelpers.NeedToRun() Then
+        If Not AppHelpers.IsDebugMode() Then
             On Error Resume Next
         End If
         CheckActiveEncoders = 0
@@ -332,7 +332,7 @@ ErrorHandler:
 
     Private Sub WriteFailureStatus(e As String)
 
-        If Not AppHelpers.NeedToRun() Then
+        If Not AppHelpers.IsDebugMode() Then
             On Error GoTo ErrorHandler
         End If
 
@@ -349,63 +349,63 @@ ErrorHandler:
         End If
 
 ErrorHandler:
-        AppHelpers.LogInterfaceUsage(String.Concat(Reflection.MethodBase.GetCurrentMethod().DeclaringType.Name, " (", Reflection.MethodBase.GetCurrentMethod().Name, ")"), False, "", False)
+        AppHelpers.LogError(String.Concat(Reflection.MethodBase.GetCurrentMethod().DeclaringType.Name, " (", Reflection.MethodBase.GetCurrentMethod().Name, ")"), False, "", False)
     End Sub
 
     Private Sub MetaCapture()
 
-        If Not AppHelpers.NeedToRun() Then
+        If Not AppHelpers.IsDebugMode() Then
             On Error GoTo ErrorHandler
         End If
 
-        Dim useMetaCapture As Boolean = Val(AppHelpers.GetSetting("Settings", "MetaCaptureOption", 0)) = 2 AndAlso CBool(AppHelpers.GetSetting("Settings", "MetaCapture", 0))
+        Dim useMetaCapture As Boolean = Val(AppHelpers.ReadSetting("Settings", "MetaCaptureOption", 0)) = 2 AndAlso CBool(AppHelpers.ReadSetting("Settings", "MetaCapture", 0))
 
         If useMetaCapture Then
             ' The server is restarted only when the configured port differs from the one it is on.
-            If CInt(AppHelpers.GetSetting("Settings", "MetaCapturePort", "8083")) <> LocalMetaServer.ServerPort Then
-                If LocalMetaServer.IsActive Then
-                    If Not LocalMetaServer.Stop() Then
-                        AppHelpers.ShowMessage("Couldn't stop local meta server." & vbNewLine & vbNewLine & "Error: " & LocalMetaServer.LastErrorString, "Server Error")
+            If CInt(AppHelpers.ReadSetting("Settings", "MetaCapturePort", "8083")) <> SockMeta.ServerPort Then
+                If SockMeta.IsActive Then
+                    If Not SockMeta.Stop() Then
+                        AppHelpers.ShowMessage("Couldn't stop local meta server." & vbNewLine & vbNewLine & "Error: " & SockMeta.LastErrorString, "Server Error")
                     End If
                 End If
-                If Not LocalMetaServer.Start("0.0.0.0", CInt(AppHelpers.GetSetting("Settings", "MetaCapturePort", "8083")), 1000) Then
-                    AppHelpers.ShowMessage("Couldn't start local meta server." & vbNewLine & vbNewLine & "Error: " & LocalMetaServer.LastErrorString, "Server Error")
+                If Not SockMeta.Start("0.0.0.0", CInt(AppHelpers.ReadSetting("Settings", "MetaCapturePort", "8083")), 1000) Then
+                    AppHelpers.ShowMessage("Couldn't start local meta server." & vbNewLine & vbNewLine & "Error: " & SockMeta.LastErrorString, "Server Error")
                 Else
-                    AppHelpers.SetServerThrottle(LocalMetaServer.ServerHandle, 1UI, 0UI)
+                    AppHelpers.SetServerThrottle(SockMeta.ServerHandle, 1UI, 0UI)
                 End If
             End If
         Else
-            If LocalMetaServer.IsActive Then
-                If Not LocalMetaServer.Stop() Then
-                    AppHelpers.ShowMessage("Couldn't stop local meta server." & vbNewLine & vbNewLine & "Error: " & LocalMetaServer.LastErrorString, "Server Error")
+            If SockMeta.IsActive Then
+                If Not SockMeta.Stop() Then
+                    AppHelpers.ShowMessage("Couldn't stop local meta server." & vbNewLine & vbNewLine & "Error: " & SockMeta.LastErrorString, "Server Error")
                 Else
-                    LocalMetaServer.Reset()
+                    SockMeta.Reset()
                 End If
             End If
         End If
 
         ' The control server uses the same condition as meta capture, so both run or stop
         ' together.
-        Dim useControlCaptureServer As Boolean = Val(AppHelpers.GetSetting("Settings", "MetaCaptureOption", 0)) = 2 AndAlso CBool(AppHelpers.GetSetting("Settings", "MetaCapture", 0))
+        Dim useControlCaptureServer As Boolean = Val(AppHelpers.ReadSetting("Settings", "MetaCaptureOption", 0)) = 2 AndAlso CBool(AppHelpers.ReadSetting("Settings", "MetaCapture", 0))
 
         If useControlCaptureServer Then
-            If CInt(AppHelpers.GetSetting("Settings", "CtrlPort", "8050")) <> ControlServer.ServerPort Then
-                If ControlServer.IsActive Then
+            If CInt(AppHelpers.ReadSetting("Settings", "CtrlPort", "8050")) <> SockServer.ServerPort Then
+                If SockServer.IsActive Then
                     ' Control server start and stop failures are not reported to the user, unlike
                     ' those of the meta server.
-                    ControlServer.Stop()
+                    SockServer.Stop()
                 End If
-                If ControlServer.Start("0.0.0.0", CInt(AppHelpers.GetSetting("Settings", "CtrlPort", "8050")), 1000) Then
-                    AppHelpers.SetServerThrottle(ControlServer.ServerHandle, 1UI, 0UI)
+                If SockServer.Start("0.0.0.0", CInt(AppHelpers.ReadSetting("Settings", "CtrlPort", "8050")), 1000) Then
+                    AppHelpers.SetServerThrottle(SockServer.ServerHandle, 1UI, 0UI)
                 End If
             End If
         Else
-            If ControlServer.IsActive Then
-                ControlServer.Stop()
+            If SockServer.IsActive Then
+                SockServer.Stop()
             End If
         End If
 
 ErrorHandler:
-        AppHelpers.LogInterfaceUsage(String.Concat(Reflection.MethodBase.GetCurrentMethod().DeclaringType.Name, " (", Reflection.MethodBase.GetCurrentMethod().Name, ")"), False, "", False)
+        AppHelpers.LogError(String.Concat(Reflection.MethodBase.GetCurrentMethod().DeclaringType.Name, " (", Reflection.MethodBase.GetCurrentMethod().Name, ")"), False, "", False)
     End Sub
 End Class

@@ -1,3 +1,5 @@
+Imports AppHost
+Imports AudioResources
 Imports System.Globalization
 Imports System.IO
 Imports System.Threading
@@ -14,7 +16,7 @@ Partial Public Class frmMainNew
 #Region "Routines to do with Encoders"
 
     Private Sub SelectEncoderRow(e As Object, f As EventArgs)
-        If Not SettingsStore.IsDebugging() Then
+        If Not AppHelpers.IsDebugMode() Then
             ' Errors go to the label only outside debugging, so in the debugger exceptions break
             ' where they occur.
             On Error GoTo L0
@@ -31,7 +33,7 @@ Partial Public Class frmMainNew
         _selectedEncoder = CType(e, ctlEncoder)
         _selectedEncoder.Selected = True
 L0:
-        SettingsStore.LogError(System.Reflection.MethodBase.GetCurrentMethod().DeclaringType.Name & " (" & System.Reflection.MethodBase.GetCurrentMethod().Name & ")", False, "", False)
+        AppHelpers.LogError(System.Reflection.MethodBase.GetCurrentMethod().DeclaringType.Name & " (" & System.Reflection.MethodBase.GetCurrentMethod().Name & ")", False, "", False)
     End Sub
 
     Private Sub OnEncoderDoubleClick(e As Object, f As EventArgs)
@@ -40,7 +42,7 @@ L0:
 
     Private Sub OnEncoderStateChanged(e As Object, f As EventArgs)
         ' With no encoder on air, a playing emergency file is faded out.
-        Dim g_OnAir As Integer = WhichEncodersAreOn()
+        Dim g_OnAir As Integer = CheckActiveEncoders()
         MainEncoder.EncodersRunning = g_OnAir
         If g_OnAir = 0 AndAlso MainEncoder.OnSilenceEmergencyFile Then
             MainEncoder.FadeEmergencyFile()
@@ -48,7 +50,7 @@ L0:
     End Sub
 
     Private Sub EditSelectedEncoder()
-        If Not SettingsStore.IsDebugging() Then
+        If Not AppHelpers.IsDebugMode() Then
             On Error GoTo L0
         End If
 
@@ -60,7 +62,7 @@ L0:
                     _selectedEncoder.Description = _selectedEncoder.Encoder.Description
                     If .Changed Then
                         If _selectedEncoder.tglActive.IsOn Then
-                            SettingsStore.ShowInfo("You made important changes to this encoder so it will now be restarted.", "Encoder Changed")
+                            AppHelpers.ShowMessage("You made important changes to this encoder so it will now be restarted.", "Encoder Changed")
                             If _selectedEncoder.tglActive.IsOn Then
                                 ' Turning the toggle off and on again restarts the encoder.
                                 ' DoEvents lets the off state be handled before the encoder is
@@ -75,11 +77,11 @@ L0:
             End With
         End If
 L0:
-        SettingsStore.LogError(System.Reflection.MethodBase.GetCurrentMethod().DeclaringType.Name & " (" & System.Reflection.MethodBase.GetCurrentMethod().Name & ")", False, "", False)
+        AppHelpers.LogError(System.Reflection.MethodBase.GetCurrentMethod().DeclaringType.Name & " (" & System.Reflection.MethodBase.GetCurrentMethod().Name & ")", False, "", False)
     End Sub
 
     Private Sub CopySelectedEncoder()
-        If Not SettingsStore.IsDebugging() Then
+        If Not AppHelpers.IsDebugMode() Then
             On Error GoTo L0
         End If
 
@@ -118,22 +120,22 @@ L0:
             End With
         End If
 L0:
-        SettingsStore.LogError(System.Reflection.MethodBase.GetCurrentMethod().DeclaringType.Name & " (" & System.Reflection.MethodBase.GetCurrentMethod().Name & ")", False, "", False)
+        AppHelpers.LogError(System.Reflection.MethodBase.GetCurrentMethod().DeclaringType.Name & " (" & System.Reflection.MethodBase.GetCurrentMethod().Name & ")", False, "", False)
     End Sub
 
     Private Sub LoadEncodersFromXml()
-        If Not SettingsStore.IsDebugging() Then
+        If Not AppHelpers.IsDebugMode() Then
             On Error GoTo L0
         End If
 
         ' Station 1 reads "encoders.xml". Higher multistation numbers add a prefix, for example
         ' "2_encoders.xml".
-        If File.Exists(SettingsStore.GetFolder("Encoders") & "\" &
-                       If(SettingsStore.g_MultiStation > 1, SettingsStore.g_MultiStation & "_", "") &
+        If File.Exists(AppHelpers.ModuleSetting("Encoders") & "\" &
+                       If(AppHelpers.ProfileNumber > 1, AppHelpers.ProfileNumber & "_", "") &
                        "encoders.xml") Then
             Dim g_EncoderSet As New DataSet
-            g_EncoderSet.ReadXml(SettingsStore.GetFolder("Encoders") & "\" &
-                                 If(SettingsStore.g_MultiStation > 1, SettingsStore.g_MultiStation & "_", "") &
+            g_EncoderSet.ReadXml(AppHelpers.ModuleSetting("Encoders") & "\" &
+                                 If(AppHelpers.ProfileNumber > 1, AppHelpers.ProfileNumber & "_", "") &
                                  "encoders.xml")
 
             ' The panel is hidden while rows are added so it does not repaint after each one.
@@ -179,7 +181,7 @@ L0:
 
         pnlEncoders.Show()
 L0:
-        SettingsStore.LogError(System.Reflection.MethodBase.GetCurrentMethod().DeclaringType.Name & " (" & System.Reflection.MethodBase.GetCurrentMethod().Name & ")", False, "", False)
+        AppHelpers.LogError(System.Reflection.MethodBase.GetCurrentMethod().DeclaringType.Name & " (" & System.Reflection.MethodBase.GetCurrentMethod().Name & ")", False, "", False)
     End Sub
 
     ''' <summary>
@@ -205,8 +207,8 @@ L0:
 
     End Sub
 
-    Private Sub OnFormLoad(sender As Object, e As EventArgs)
-        If Not SettingsStore.IsDebugging() Then
+    Private Sub OnFormLoad(sender As Object, e As EventArgs) Handles Me.Load
+        If Not AppHelpers.IsDebugMode() Then
             On Error GoTo L0
         End If
 
@@ -233,8 +235,8 @@ L0:
 
         tmrGeneral.Interval = 25
         tmrGeneral.Enabled = True
-        tmrCheckTimeAndDate.Interval = 500
-        tmrCheckTimeAndDate.Enabled = True
+        tmrCheck.Interval = 500
+        tmrCheck.Enabled = True
         tmrCastServiceHealth.Interval = 1000
         ' A thread's name can be set only once, and a second assignment throws, so this line must
         ' run once per process.
@@ -260,51 +262,51 @@ L0:
         ' are loaded and monitoring has begun.
         tmrCastServiceHealth.Enabled = True
 
-        SettingsStore.WriteLog("Version: " & SettingsStore.GetVersion(), True, False)
+        AppHelpers.WriteLog("Version: " & AppHelpers.GetVersion(), True, False)
 ' The label is also reached when no error occurs, so this logging runs on every call. The tray
 ' check below it runs even if startup stopped partway.
 L0:
-        SettingsStore.LogError(System.Reflection.MethodBase.GetCurrentMethod().DeclaringType.Name & " (" & System.Reflection.MethodBase.GetCurrentMethod().Name & ")", False, "", False)
-        If SettingsStore.g_MinimiseToTray Then
+        AppHelpers.LogError(System.Reflection.MethodBase.GetCurrentMethod().DeclaringType.Name & " (" & System.Reflection.MethodBase.GetCurrentMethod().Name & ")", False, "", False)
+        If AppHelpers.StartMinimised Then
             WindowState = FormWindowState.Minimized
         End If
 
     End Sub
 
     Private Sub InitialiseLicence()
-        If Not SettingsStore.IsDebugging() Then
+        If Not AppHelpers.IsDebugMode() Then
             On Error GoTo L0
         End If
 
         ' In LM mode the ProLicense path is used and g_Licensed is left as it was.
-        If Not SettingsStore.IsLmMode() Then
-            SettingsStore.g_License = New Licence
-            SettingsStore.g_License.Product = Licence.Products.LiveStream
-            If SettingsStore.g_License.Start(SettingsStore.ReadSetting("License", "License_Email", ""),
-                                             SettingsStore.ReadSetting("License", "License_Code", ""),
+        If Not AppHelpers.IsLmMode() Then
+            AppHelpers.g_License = New Licence
+            AppHelpers.g_License.Product = Licence.Products.LiveStream
+            If AppHelpers.g_License.Start(AppHelpers.ReadSetting("License", "License_Email", ""),
+                                             AppHelpers.ReadSetting("License", "License_Code", ""),
                                              Licence.LicenseFunction.ValidateLicense, False) Then
-                SettingsStore.g_Licensed = True
+                AppHelpers.g_Licensed = True
             Else
-                SettingsStore.g_Licensed = False
+                AppHelpers.g_Licensed = False
             End If
-            SettingsStore.WriteLog("License Result: " & SettingsStore.g_License.ErrorCode & " " &
-                                   SettingsStore.g_License.ErrorDescription & " " &
-                                   SettingsStore.g_License.LastSeverUsed &
-                                   " Licensed = " & SettingsStore.g_Licensed, True, False)
+            AppHelpers.WriteLog("License Result: " & AppHelpers.g_License.ErrorCode & " " &
+                                   AppHelpers.g_License.ErrorDescription & " " &
+                                   AppHelpers.g_License.LastSeverUsed &
+                                   " Licensed = " & AppHelpers.g_Licensed, True, False)
         Else
-            SettingsStore.g_ProLicense = New ProLicense
+            AppHelpers.g_ProLicense = New ProLicense
         End If
         SetApplicationTitle()
 L0:
-        SettingsStore.LogError(System.Reflection.MethodBase.GetCurrentMethod().DeclaringType.Name & " (" & System.Reflection.MethodBase.GetCurrentMethod().Name & ")", False, "", False)
+        AppHelpers.LogError(System.Reflection.MethodBase.GetCurrentMethod().DeclaringType.Name & " (" & System.Reflection.MethodBase.GetCurrentMethod().Name & ")", False, "", False)
     End Sub
 
     Private Sub PaintGradientBands(sender As Object, e As PaintEventArgs) Handles pnlControl.Paint
-        If Not SettingsStore.IsDebugging() Then
+        If Not AppHelpers.IsDebugMode() Then
             On Error GoTo L0
         End If
 
-        SettingsStore.PaintGradient(sender, e, ColorTranslator.FromHtml("#282828"), ColorTranslator.FromHtml("#242424"))
+        AppHelpers.PaintGradient(sender, e, ColorTranslator.FromHtml("#282828"), ColorTranslator.FromHtml("#242424"))
 
         Dim g As Graphics = e.Graphics
         Dim targetPixels As Single = 8
@@ -323,15 +325,15 @@ L0:
         e.Graphics.DrawLine(New Pen(ColorTranslator.FromHtml("#404040"), 1), New Point(0, 0), New Point(goalWidth, 0))
         e.Graphics.DrawLine(New Pen(ColorTranslator.FromHtml("#404040"), 1), New Point(0, goalHeight - 1), New Point(goalWidth, goalHeight - 1))
 L0:
-        SettingsStore.LogError(System.Reflection.MethodBase.GetCurrentMethod().DeclaringType.Name & " (" & System.Reflection.MethodBase.GetCurrentMethod().Name & ")", False, "", False)
+        AppHelpers.LogError(System.Reflection.MethodBase.GetCurrentMethod().DeclaringType.Name & " (" & System.Reflection.MethodBase.GetCurrentMethod().Name & ")", False, "", False)
     End Sub
 
-    Private Sub PaintDividerLines(sender As Object, e As PaintEventArgs)
-        If Not SettingsStore.IsDebugging() Then
+    Private Sub PaintDividerLines(sender As Object, e As PaintEventArgs) Handles pnlFooter.Paint
+        If Not AppHelpers.IsDebugMode() Then
             On Error GoTo L0
         End If
 
-        SettingsStore.PaintGradient(sender, e, ColorTranslator.FromHtml("#171717"), ColorTranslator.FromHtml("#272727"))
+        AppHelpers.PaintGradient(sender, e, ColorTranslator.FromHtml("#171717"), ColorTranslator.FromHtml("#272727"))
 
         e.Graphics.DrawLine(New Pen(ColorTranslator.FromHtml("#404040"), 1), New Point(0, 0), New Point(sender.Width, 0))
         ' Two adjacent lines, 25 and 24 px left of the icon, form a two-tone divider inset 6 px
@@ -339,20 +341,20 @@ L0:
         e.Graphics.DrawLine(New Pen(ColorTranslator.FromHtml("#303030"), 1), New Point(pctIcon.Left - 25, 6), New Point(pctIcon.Left - 25, sender.height - 6))
         e.Graphics.DrawLine(New Pen(ColorTranslator.FromHtml("#404040"), 1), New Point(pctIcon.Left - 24, 6), New Point(pctIcon.Left - 24, sender.height - 6))
 L0:
-        SettingsStore.LogError(System.Reflection.MethodBase.GetCurrentMethod().DeclaringType.Name & " (" & System.Reflection.MethodBase.GetCurrentMethod().Name & ")", False, "", False)
+        AppHelpers.LogError(System.Reflection.MethodBase.GetCurrentMethod().DeclaringType.Name & " (" & System.Reflection.MethodBase.GetCurrentMethod().Name & ")", False, "", False)
     End Sub
 
-    Private Sub UpdateStatusDisplay(sender As Object, e As EventArgs)
-        If Not SettingsStore.IsDebugging() Then
+    Private Sub UpdateStatusDisplay(sender As Object, e As EventArgs) Handles tmrGeneral.Tick
+        If Not AppHelpers.IsDebugMode() Then
             On Error GoTo L0
         End If
 
         ' This counts every encoder row, whether or not it is running.
-        SettingsStore.g_OnAirSlots = pnlEncoders.Controls.Count
-        lblEncoderCount.Text = SettingsStore.g_OnAirSlots
+        AppHelpers.g_OnAirSlots = pnlEncoders.Controls.Count
+        lblEncoderCount.Text = AppHelpers.g_OnAirSlots
 
         ' The licence notice takes priority over the now-playing title.
-        If Not SettingsStore.g_Licensed AndAlso SettingsStore.IsDemoPeriodOver() Then
+        If Not AppHelpers.g_Licensed AndAlso AppHelpers.IsDemoPeriodOver() Then
             pctIcon.Image = ImageResources.AmberLED_Info
             lblInformation.Text =
                 "You need a license to remove the demo message from the stream"
@@ -367,11 +369,11 @@ L0:
             lblInformation.Text = ""
         End If
 L0:
-        SettingsStore.LogError(System.Reflection.MethodBase.GetCurrentMethod().DeclaringType.Name & " (" & System.Reflection.MethodBase.GetCurrentMethod().Name & ")", False, "", False)
+        AppHelpers.LogError(System.Reflection.MethodBase.GetCurrentMethod().DeclaringType.Name & " (" & System.Reflection.MethodBase.GetCurrentMethod().Name & ")", False, "", False)
     End Sub
 
-    Private Sub UpdateLevelMeters(sender As Object, e As EventArgs)
-        If Not SettingsStore.IsDebugging() Then
+    Private Sub UpdateLevelMeters(sender As Object, e As EventArgs) Handles tmrLevels.Tick
+        If Not AppHelpers.IsDebugMode() Then
             On Error GoTo L0
         End If
 
@@ -401,23 +403,23 @@ L0:
         ' 50.
         SendLevelsToMonitor(CByte((Math.Max(_rightLevel, _leftLevel) / 32768.0) * 100.0))
 L0:
-        SettingsStore.LogError(System.Reflection.MethodBase.GetCurrentMethod().DeclaringType.Name & " (" & System.Reflection.MethodBase.GetCurrentMethod().Name & ")", False, "", False)
+        AppHelpers.LogError(System.Reflection.MethodBase.GetCurrentMethod().DeclaringType.Name & " (" & System.Reflection.MethodBase.GetCurrentMethod().Name & ")", False, "", False)
     End Sub
 
     Public Sub SendLevelsToMonitor(L As Byte)
-        If CBool(SettingsStore.ReadSetting("Settings", "SendLevelsToMonitor", False)) And Not SettingsStore.g_LevelsSuspended Then
-            Dim sqlServer As String = CStr(SettingsStore.ReadSetting("Settings", "SQLServer", "localhost\p1sqlexpress"))
+        If CBool(AppHelpers.ReadSetting("Settings", "SendLevelsToMonitor", False)) And Not AppHelpers.g_LevelsSuspended Then
+            Dim sqlServer As String = CStr(AppHelpers.ReadSetting("Settings", "SQLServer", "localhost\p1sqlexpress"))
             Dim slashIndex As Integer = sqlServer.IndexOf("\")
             ' Only the host part of the SQL server setting is used, so "localhost\p1sqlexpress"
             ' gives "localhost". A value without a backslash is used whole.
-            SettingsStore.g_LevelMonitor.MonitorMachine = If(slashIndex >= 0, sqlServer.Substring(0, slashIndex), sqlServer)
-            SettingsStore.g_LevelMonitor.Multistation = CInt(SettingsStore.ReadSetting("Settings", "MultiStation", 1))
-            SettingsStore.g_LevelMonitor.StartServer()
-            SettingsStore.g_LevelMonitor.Send(CStr(L))
+            AppHelpers.g_LevelMonitor.MonitorMachine = If(slashIndex >= 0, sqlServer.Substring(0, slashIndex), sqlServer)
+            AppHelpers.g_LevelMonitor.Multistation = CInt(AppHelpers.ReadSetting("Settings", "MultiStation", 1))
+            AppHelpers.g_LevelMonitor.StartServer()
+            AppHelpers.g_LevelMonitor.Send(CStr(L))
         Else
             ' This runs on every call while sending is off or suspended, not only when the setting
             ' changes.
-            SettingsStore.g_LevelMonitor.StopServer()
+            AppHelpers.g_LevelMonitor.StopServer()
         End If
     End Sub
 
@@ -426,19 +428,19 @@ L0:
 
     End Sub
 
-    Private Sub MinimiseToTray(sender As Object, e As EventArgs)
-        If Not SettingsStore.IsDebugging() Then
+    Private Sub MinimiseToTray(sender As Object, e As EventArgs) Handles Me.Resize
+        If Not AppHelpers.IsDebugMode() Then
             On Error GoTo L0
         End If
 
         ' The form hides to the tray only when the setting is on and the window is already
         ' minimised.
-        If CBool(SettingsStore.ReadSetting("Settings", "Minimise", 0)) AndAlso Me.WindowState = FormWindowState.Minimized Then
+        If CBool(AppHelpers.ReadSetting("Settings", "Minimise", 0)) AndAlso Me.WindowState = FormWindowState.Minimized Then
             Me.Visible = False
-            NotifyIcon.Visible = True
+            NotifyIcon1.Visible = True
         End If
 L0:
-        SettingsStore.LogError(System.Reflection.MethodBase.GetCurrentMethod().DeclaringType.Name & " (" & System.Reflection.MethodBase.GetCurrentMethod().Name & ")", False, "", False)
+        AppHelpers.LogError(System.Reflection.MethodBase.GetCurrentMethod().DeclaringType.Name & " (" & System.Reflection.MethodBase.GetCurrentMethod().Name & ")", False, "", False)
     End Sub
 
 

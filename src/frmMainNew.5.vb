@@ -1,3 +1,4 @@
+Imports AppHost
 Imports System.IO
 Imports System.Reflection
 Imports SocketTools
@@ -9,39 +10,39 @@ Partial Public Class frmMainNew
         'setup Main form title
         On Error GoTo Handler
 
-        Dim CheckAlternateVersionAreaDetails As Integer = EncoderCount()
+        Dim CheckAlternateVersionAreaDetails As Integer = CheckActiveEncoders()
 
         Dim tmpText As String = ""
 
-        tmpText = "LiveStream" & " " & "v" & CurrentVersion() & " " & "[" & If(Is_IDE(), "Licensed - IDE", If(IsLicenseValid(), LicenseObject.ExpiryDateText, License.LicenseText)) & "]" & If(AlternateVersionArea.ToUpper.Length > 0, " [" & AlternateVersionArea.ToUpper & "]", "") & If(MetaSyncEnabled, " [MS:" & MetaSyncStation & "]", "")
+        tmpText = "LiveStream" & " " & "v" & GetVersion() & " " & "[" & If(IsDebugMode(), "Licensed - IDE", If(IsLmMode(), g_ProLicense.ExpiryDateText, g_License.LicenseText)) & "]" & If(ProfileName.ToUpper.Length > 0, " [" & ProfileName.ToUpper & "]", "") & If(UseProfile, " [MS:" & ProfileNumber & "]", "")
         Me.Text = tmpText
 Handler:
-        WriteToErrorLog(MethodBase.GetCurrentMethod.DeclaringType.Name & " (" & MethodBase.GetCurrentMethod.Name & ")", , , False)
+        LogError(MethodBase.GetCurrentMethod.DeclaringType.Name & " (" & MethodBase.GetCurrentMethod.Name & ")", , , False)
     End Sub
 
-    Private Sub HandleFormLoad(sender As Object, e As EventArgs)
+    Private Sub HandleFormLoad(sender As Object, e As EventArgs) Handles tmrMaintenance.Tick
 
         On Error GoTo Handler
 
-        If IsLicenseValid() = False Then
-            If Is_IDE() = True Then
-                hasALicense = True
+        If IsLmMode() = False Then
+            If IsDebugMode() = True Then
+                g_Licensed = True
             Else
-                hasALicense = License.HasALicense
+                g_Licensed = g_License.HasALicense
             End If
         Else
-            If Is_IDE() = True Then
-                hasALicense = True
+            If IsDebugMode() = True Then
+                g_Licensed = True
             Else
-                hasALicense = LicenseObject._HasALicense
+                g_Licensed = g_ProLicense._HasALicense
             End If
-            If MetaSyncStation > 1 Then
-                If LicenseObject.MultiStationLimit.Contains(CStr(MetaSyncStation)) = False Then
-                    hasALicense = False
+            If ProfileNumber > 1 Then
+                If g_ProLicense.MultiStationLimit.Contains(CStr(ProfileNumber)) = False Then
+                    g_Licensed = False
                 End If
             End If
         End If
-        If hasALicense = True Then
+        If g_Licensed = True Then
 
             'maintenance jobs
             For StartMaintenanceAt As Integer = 0 To 23
@@ -66,15 +67,15 @@ Handler:
         SetApplicationTitle()
 
 Handler:
-        WriteToErrorLog(MethodBase.GetCurrentMethod.DeclaringType.Name & " (" & MethodBase.GetCurrentMethod.Name & ")", , , False)
+        LogError(MethodBase.GetCurrentMethod.DeclaringType.Name & " (" & MethodBase.GetCurrentMethod.Name & ")", , , False)
 
     End Sub
 
-    Private Sub OnMetaCommandReceived(sender As Object, e As InternetServer.ReadEventArgs)
+    Private Sub OnMetaCommandReceived(sender As Object, e As InternetServer.ReadEventArgs) Handles SockMeta.OnRead
         'meta data retrieval
 
         Dim varBuffer As String = ""
-        is_InternetServer_Meta.Read(e.Handle, varBuffer)
+        SockMeta.Read(e.Handle, varBuffer)
         varBuffer = varBuffer.Trim
 
         Try
@@ -82,7 +83,7 @@ Handler:
             If varBuffer <> "" Then
                 If varBuffer.Length > 1 Then
 
-                    ShowDebugText("Incoming Command: " & varBuffer, True, True)
+                    WriteLog("Incoming Command: " & varBuffer, True, True)
 
                     Dim ItemSgl As String = ""
                     Dim Item As String = ""
@@ -106,54 +107,54 @@ Handler:
                     Next
 
                     Dim metaText As String = ""
-                    Dim SplitChar As String = GetSetting("Settings", "MetaCaptureSeparator", "-").ToString.Trim
+                    Dim SplitChar As String = ReadSetting("Settings", "MetaCaptureSeparator", "-").ToString.Trim
                     If SplitChar = "" Then SplitChar = "-"
                     SplitChar = " " & SplitChar & " "
-                    If Val(GetSetting("Settings", "MetaCapturePriority", 0)) = 0 Then
+                    If Val(ReadSetting("Settings", "MetaCapturePriority", 0)) = 0 Then
                         metaText = ItemSgl & If(Item <> "", IIf(ItemSgl <> "", SplitChar, "") & Item, "")
                     Else
                         metaText = Item & If(ItemSgl <> "", IIf(Item <> "", SplitChar, "") & ItemSgl, "")
                     End If
 
                     Me.BeginInvoke(Sub()
-                                       Me.ui_CurrentHostSong = metaText
-                                       UpdateMetaDisplay()
+                                       Me._currentMetadata = metaText
+                                       UpdateStatusDisplay(Nothing, Nothing)
                                    End Sub)
 
                     _currentMetadata = metaText
 
                     'send ok to server
                     Dim is_InternetServerResponseData As String = "Ok" & vbCrLf
-                    is_InternetServerConnection.Write(e.Handle, is_InternetServerResponseData, is_InternetServerResponseData.Length)
+                    SockMeta.Write(e.Handle, is_InternetServerResponseData, is_InternetServerResponseData.Length)
 
                 End If
             End If
 
         Catch ex As Exception
             Dim is_InternetServerResponseData As String = "Fail (" & Err.Description & ")" & vbCrLf
-            is_InternetServerConnection.WriteLine(e.Handle, is_InternetServerResponseData, is_InternetServerResponseData.Length)
+            SockMeta.WriteLine(e.Handle, is_InternetServerResponseData, is_InternetServerResponseData.Length)
         End Try
 
     End Sub
 
-    Private Sub UpdateLevels(ByRef M As Integer, ByRef S As Integer)
+    Private Sub UpdateLevels(ByRef M As Integer, ByRef S As Integer) Handles MainEncoder.RecordLevel
         On Error GoTo Handler
         _leftLevel = M
         _rightLevel = S
 Handler:
-        WriteToErrorLog(MethodBase.GetCurrentMethod.DeclaringType.Name & " (" & MethodBase.GetCurrentMethod.Name & ")", , , False)
+        LogError(MethodBase.GetCurrentMethod.DeclaringType.Name & " (" & MethodBase.GetCurrentMethod.Name & ")", , , False)
     End Sub
 
-    Private Sub LogMessage(ByRef txt As String)
+    Private Sub LogMessage(ByRef txt As String) Handles MainEncoder.Message
         'just to centralize the single debug output
-        ShowDebugText(txt, True, True)
+        WriteLog(txt, True, True)
     End Sub
 
-    Private Sub RefreshMetaFile(sender As Object, e As EventArgs)
+    Private Sub RefreshMetaFile(sender As Object, e As EventArgs) Handles tmrMeta.Tick
 
         Static _metaFileTimestamp As Date = "00:00:00"
-        Dim metaFile As String = GetSetting("Settings", "MetaFile", "")
-        If Val(GetSetting("Settings", "MetaCaptureOption", 0)) = 1 Then
+        Dim metaFile As String = ReadSetting("Settings", "MetaFile", "")
+        If Val(ReadSetting("Settings", "MetaCaptureOption", 0)) = 1 Then
             'file
             If File.Exists(metaFile) Then
                 Dim fInf = File.GetLastWriteTime(metaFile)
@@ -162,7 +163,7 @@ Handler:
                     Try
 
                         Dim MetaInfo As String = ""
-                        If GetSetting("Settings", "MetaFirstLine", 0) Then
+                        If ReadSetting("Settings", "MetaFirstLine", 0) Then
                             Dim fileLines = File.ReadLines(metaFile, System.Text.Encoding.UTF7)
                             If fileLines.Count > 0 Then
                                 MetaInfo = fileLines.ElementAtOrDefault(0)
@@ -174,9 +175,9 @@ Handler:
                             Next
                         End If
 
-                        If GetSetting("Settings", "MetaFileReverse", False) Then
-                            Dim parts() As String = MetaInfo.Split(New Char() {GetSetting("Settings", "MetaFileSeperator", "-").ToString.Trim})
-                            If UBound(parts) > 0 Then MetaInfo = parts(1) & GetSetting("Settings", "MetaFileSeperator", "-") & parts(0)
+                        If ReadSetting("Settings", "MetaFileReverse", False) Then
+                            Dim parts() As String = MetaInfo.Split(New Char() {ReadSetting("Settings", "MetaFileSeperator", "-").ToString.Trim})
+                            If UBound(parts) > 0 Then MetaInfo = parts(1) & ReadSetting("Settings", "MetaFileSeperator", "-") & parts(0)
                         End If
 
                         _currentMetadata = MetaInfo
@@ -192,7 +193,7 @@ Handler:
 
     End Sub
 
-    Private Sub frmMainNew_FormClosing(sender As Object, e As FormClosingEventArgs)
+    Private Sub frmMainNew_FormClosing(sender As Object, e As FormClosingEventArgs) Handles Me.FormClosing
 
         If e.CloseReason = CloseReason.UserClosing Then
             'give them the option to not close
@@ -214,11 +215,11 @@ Handler:
         On Error GoTo Handler
 
         'license object
-        If IsNothing(LicenseObject) = False Then LicenseObject.Disconnect()
+        If IsNothing(g_ProLicense) = False Then g_ProLicense.Disconnect()
 
         'close the internet servers
-        is_InternetServerConnection.[Stop]()
-        is_InternetServer_Meta.[Stop]()
+        SockServer.[Stop]()
+        SockMeta.[Stop]()
 
         WebServerObject.Dispose()
 
@@ -230,13 +231,12 @@ Handler:
         StopLogging()
 
         'save settings
-        SaveAllSettings()
+        SaveEncoders()
 
         'close bass
         MainEncoder.Dispose()
 
         'force close all
-        CloseAllForms(Me)
         For f As Integer = Application.OpenForms.Count - 1 To 0 Step -1
             Dim fm As Form = Application.OpenForms(f)
             If fm.Name <> "frmMainNew" Then
@@ -245,23 +245,24 @@ Handler:
         Next
 
         'objects only (not forms)
-        If IsNothing(LicenseObject) = False Then LicenseObject.Dispose()
+        If IsNothing(g_ProLicense) = False Then g_ProLicense.Dispose()
 
 Handler:
-        WriteToErrorLog(MethodBase.GetCurrentMethod.DeclaringType.Name & " (" & MethodBase.GetCurrentMethod.Name & ")", , , False)
+        LogError(MethodBase.GetCurrentMethod.DeclaringType.Name & " (" & MethodBase.GetCurrentMethod.Name & ")", , , False)
 
     End Sub
 
-    Private Sub tmrSplash_Tick(sender As Object, e As EventArgs)
+    Private Sub tmrSplash_Tick(sender As Object, e As EventArgs) Handles tmrStart.Tick
         'splash screen
-        tmrSplash.Enabled = False
+        tmrStart.Enabled = False
         MetaCapture()
+        WebServerObject = New HTTPServer
         SetEncodersActive(True)
         UpdateOutputMonitor()
     End Sub
 
-    Private Sub SetWarningMeterColors()
-        barFadeEmergency()
+    Private Sub SetWarningMeterColors() Handles MainEncoder.EmergencyFileStarted
+        PlayEmergencyFile()
         Me.BeginInvoke(Sub()
                            barLeft.ColorLower = Color.LightPink
                            barLeft.ColorMiddle = Color.Pink
@@ -274,7 +275,7 @@ Handler:
                        End Sub)
     End Sub
 
-    Private Sub SetNormalMeterColors()
+    Private Sub SetNormalMeterColors() Handles MainEncoder.EmergencyFileStopped
         FadeEmergencyFile()
         Me.BeginInvoke(Sub()
                            barLeft.ColorLower = Color.Green
@@ -293,19 +294,19 @@ Handler:
     End Sub
 
     Private Sub OnResetRequested(sender As Object, e As EventArgs)
-        ResetApplication()
+        [Module].ResetState()
     End Sub
 
-    Private Sub OnSocketCommandReceived(sender As Object, e As InternetServer.ReadEventArgs)
+    Private Sub OnSocketCommandReceived(sender As Object, e As InternetServer.ReadEventArgs) Handles SockServer.OnRead
 
         Try
 
             Dim isBuffer As String = ""
-            is_InternetServer_Meta.Read(e.Handle, isBuffer)
+            SockServer.Read(e.Handle, isBuffer)
 
             If isBuffer.Trim <> "" Then
 
-                ShowDebugText("Incoming Socket Command: " & isBuffer, True, True)
+                WriteLog("Incoming Socket Command: " & isBuffer, True, True)
 
                 Dim sCommand() As String = isBuffer.Trim.ToUpper.Split(" "c)
                 Select Case sCommand(0)
@@ -406,12 +407,12 @@ Handler:
             End If
 
         Catch ex As Exception
-            WriteToErrorLog(MethodBase.GetCurrentMethod.DeclaringType.Name & " (" & MethodBase.GetCurrentMethod.Name & ")", , , False)
+            LogError(MethodBase.GetCurrentMethod.DeclaringType.Name & " (" & MethodBase.GetCurrentMethod.Name & ")", , , False)
         End Try
 
     End Sub
 
-    Private Sub OnMinuteTimerTick(sender As Object, e As EventArgs)
+    Private Sub OnMinuteTimerTick(sender As Object, e As EventArgs) Handles tmrLog.Tick
         Dim minutesToday As Integer = DateDiff(DateInterval.Minute, CDate(Now.Date & " 00:00:00"), Now)
         If MixerChannel <> 0 And MixerChannelNoDsp <> 0 And (minutesToday Mod _deviceIndex = 0 And _lastTimerMinute <> minutesToday) Or _forceTimerTick Then
             _lastTimerMinute = minutesToday
@@ -421,14 +422,14 @@ Handler:
 
     End Sub
 
-    Private Sub OnBufferTimerTick(sender As Object, e As EventArgs)
+    Private Sub OnBufferTimerTick(sender As Object, e As EventArgs) Handles tmrBuffer.Tick
 
         On Error Resume Next
         tmrBuffer.Stop()
 
     End Sub
 
-    Private Sub RestoreFromTray(sender As Object, e As EventArgs)
+    Private Sub RestoreFromTray(sender As Object, e As EventArgs) Handles NotifyIcon1.DoubleClick
         Me.Visible = True
         Me.WindowState = FormWindowState.Normal
         frmTransparencyForm.Visible = False
@@ -442,31 +443,31 @@ Handler:
 
     End Sub
 
-    Private Sub OnPrimaryActionClicked(sender As Object, e As EventArgs)
+    Private Sub OnPrimaryActionClicked(sender As Object, e As EventArgs) Handles cmdCopy.Click
         CopySelectedEncoder()
     End Sub
 
-    Private Sub OnSecondActionClicked(sender As Object, e As EventArgs)
+    Private Sub OnSecondActionClicked(sender As Object, e As EventArgs) Handles cmdAdd.Click
         AddEncoder()
     End Sub
 
-    Private Sub OnThirdActionClicked(sender As Object, e As EventArgs)
+    Private Sub OnThirdActionClicked(sender As Object, e As EventArgs) Handles cmdDelete.Click
         DeleteEncoder()
     End Sub
 
-    Private Sub OnFourthActionClicked(sender As Object, e As EventArgs)
+    Private Sub OnFourthActionClicked(sender As Object, e As EventArgs) Handles cmdEdit.Click
         EditSelectedEncoder()
     End Sub
 
-    Private Sub OnStreamStopped(sender As Object, e As EventArgs)
+    Private Sub OnStreamStopped(sender As Object, e As EventArgs) Handles cmdStartAll.Click
         SetEncodersActive(False)
     End Sub
 
-    Private Sub OnFifthActionClicked(sender As Object, e As EventArgs)
+    Private Sub OnFifthActionClicked(sender As Object, e As EventArgs) Handles cmdStopAll.Click
         StopAllEncoders()
     End Sub
 
-    Private Sub ToggleLogWindow(sender As Object, e As EventArgs)
+    Private Sub ToggleLogWindow(sender As Object, e As EventArgs) Handles cmdLog.Click
         If My.Forms.frmLog.Visible = True Then
             My.Forms.frmLog.Focus()
         Else
@@ -474,18 +475,18 @@ Handler:
         End If
     End Sub
 
-    Private Sub OnSixthActionClicked(sender As Object, e As EventArgs)
+    Private Sub OnSixthActionClicked(sender As Object, e As EventArgs) Handles cmdSettings.Click
         ApplySettings()
     End Sub
 
-    Private Sub HideAndDisposeTray(sender As Object, e As EventArgs)
+    Private Sub HideAndDisposeTray(sender As Object, e As EventArgs) Handles Me.FormClosed
         frmTransparencyForm.Visible = False
         frmTransparencyForm.Dispose()
     End Sub
 
-    Private Sub OnClientConnected(sender As Object, e As InternetServer.ConnectEventArgs)
+    Private Sub OnClientConnected(sender As Object, e As InternetServer.ConnectEventArgs) Handles SockMeta.OnConnect
         On Error Resume Next
-        SetClientOption(e.Handle, 1, 0)
+        SetServerThrottle(e.Handle, 1, 0)
     End Sub
 
 End Class

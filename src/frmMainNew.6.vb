@@ -6,10 +6,57 @@ Imports Newtonsoft
 Partial Public Class frmMainNew
     Inherits DevExpress.XtraEditors.XtraForm
 
-    Private Sub OnServerConnect(sender As Object, e As SocketTools.InternetServer.ConnectEventArgs)
+    Friend WithEvents tmrGeneral As New Timer
+    Friend WithEvents tmrCastServiceHealth As New Timer
+    Friend WithEvents tmrMultistationHealth As New Timer
+    Friend WithEvents tmrBuffer As New Timer
+    Private WebServerObject As HTTPServer
+
+    Public Sub New()
+        InitializeComponent()
+        tmrLevels = New Timer
+        tmrMeta = New Timer With {.Interval = 1000, .Enabled = True}
+        tmrStart = New Timer With {.Interval = 1000, .Enabled = True}
+        tmrLog = New Timer
+        tmrCheck = New Timer
+        SockServer = New SocketTools.InternetServer
+        SockMeta = New SocketTools.InternetServer
+        MainEncoder = New Encoder
+    End Sub
+
+    ''' <summary>
+    ''' Moves the queued program messages into the log window, oldest first.
+    ''' </summary>
+    Private Sub ShowQueuedLogMessages(sender As Object, e As EventArgs) Handles tmrLogMessage.Tick
+        Dim line As String = Nothing
+        Do While AppHost.AppHelpers.ProgramLog.TryDequeue(line)
+            My.Forms.frmLog.UpdateLogWindow(0, line)
+        Loop
+    End Sub
+
+    ''' <summary>
+    ''' The emergency file's fade-out has ended: the stream is stopped and freed.
+    ''' </summary>
+    Private Sub StreamLevel(handle As Integer, channel As Integer, data As Integer, user As IntPtr)
+        _fadingOutEmergencyFile = False
+        StopPlayback()
+    End Sub
+
+    ''' <summary>
+    ''' Stops and resets the meta and control servers; MetaCapture then starts them again.
+    ''' </summary>
+    Private Sub CloseInternetServerRoutine()
+        SockMeta.Stop()
+        SockMeta.Reset()
+        SockServer.Stop()
+        SockServer.Reset()
+        MetaCapture()
+    End Sub
+
+    Private Sub OnServerConnect(sender As Object, e As SocketTools.InternetServer.ConnectEventArgs) Handles SockServer.OnConnect
         ' Any error from Accept is discarded, so a failed accept leaves no trace here.
         On Error Resume Next
-        TCPServer.Accept(e.Handle, SocketTools.InternetServer.AcceptOptions.Suspended)
+        SockServer.Accept(e.Handle, SocketTools.InternetServer.AcceptOptions.Suspended)
     End Sub
 
     Private Class ListItem

@@ -26,8 +26,8 @@ Public Class frmOutputMonitor
 
     Private Function LoadAllDevicess()
 
-        ' Resume Next applies only when SuppressErrors is False.
-        If AppHost.SettingsStore.SuppressErrors = True Then
+        ' Resume Next applies only when IsDebugMode() is False.
+        If AppHost.AppHelpers.IsDebugMode() = True Then
         Else
             On Error Resume Next
         End If
@@ -53,11 +53,14 @@ Public Class frmOutputMonitor
     End Sub
 
     Private Sub frmOutputMonitor_Load(sender As Object, e As EventArgs) Handles Me.Load
-
+        cboDevices.Text = CStr(AppHost.AppHelpers.ReadSetting("Settings", "OutputMonitor", ""))
+        chkEnable.Checked = CBool(AppHost.AppHelpers.ReadSetting("Settings", "OutputMonitorEnable", 0))
     End Sub
 
     Private Sub cmdSave_Click(sender As Object, e As EventArgs) Handles cmdSave.Click
         blnOK = True
+        AppHost.AppHelpers.SaveSetting("Settings", "OutputMonitor", cboDevices.Text)
+        AppHost.AppHelpers.SaveSetting("Settings", "OutputMonitorEnable", chkEnable.Checked)
 
         Me.Close()
     End Sub

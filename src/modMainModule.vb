@@ -14,7 +14,7 @@ Public Class LoggingClass
     ''' MACHINE LorreRio LiveStream Title Event Log.log". The title part is left out when AppTitle
     ''' is empty.
     ''' </summary>
-    Private LogFileName As String = DateTime.Now.ToString("yyyy-MM-dd") & " " & strAppName & " LorreRio LiveStream" & If(AppHelpers.AppTitle = "", "", " " & AppHelpers.AppTitle) & " Event Log.log"
+    Private LogFileName As String = DateTime.Now.ToString("yyyy-MM-dd") & " " & strAppName & " LorreRio LiveStream" & If(AppHelpers.ProfileName = "", "", " " & AppHelpers.ProfileName) & " Event Log.log"
     Public DebuggingOn As Boolean = True
 #Region "Timers"
     Private WithEvents tmrStuff As New Timer
@@ -28,7 +28,7 @@ Public Class LoggingClass
         On Error Resume Next
         ' 1 second
 
-        LogFileName = DateTime.Now.ToString("yyyy-MM-dd") & " " & strAppName & " LorreRio LiveStream" & If(AppHelpers.AppTitle = "", "", " " & AppHelpers.AppTitle) & " Event Log.log"
+        LogFileName = DateTime.Now.ToString("yyyy-MM-dd") & " " & strAppName & " LorreRio LiveStream" & If(AppHelpers.ProfileName = "", "", " " & AppHelpers.ProfileName) & " Event Log.log"
     End Sub
 #End Region
 
@@ -211,7 +211,7 @@ Public Class ProLicense : Implements IDisposable
                 Return ExpiryDateText
             End If
         Else
-            AppHelpers.ProgramLogNOSEND(LicenseStatusText, True, False)
+            AppHelpers.WriteLog(LicenseStatusText, True, False)
 
             Return "Not Licensed"
 
@@ -220,7 +220,7 @@ Public Class ProLicense : Implements IDisposable
     End Function
 
     Private _Product As String = "LiveStream"
-    Private _ProductVer As String = AppHelpers.GetProductVersion()
+    Private _ProductVer As String = AppHelpers.GetVersion()
 
     Public Sub New()
 
@@ -264,7 +264,7 @@ Public Class ProLicense : Implements IDisposable
         Dim Response As String = ""
         Dim issuccess As Boolean
         ' When AutoLicense is off, nothing is sent and False is returned.
-        If CBool(AppHelpers.GetSetting("Settings", "AutoLicense", True)) = True Then
+        If CBool(AppHelpers.ReadSetting("Settings", "AutoLicense", True)) = True Then
             Response = "license_connect"
             Response = Response & "&license_guid=" & tmpGuid
             Response = Response & "&license_product=" & _Product
@@ -322,7 +322,7 @@ Public Class ProLicense : Implements IDisposable
                 tmrLicense.Enabled = True
 
             End If
-            AppHelpers.ProgramLogError(Reflection.MethodBase.GetCurrentMethod.DeclaringType.Name & " (" & Reflection.MethodBase.GetCurrentMethod.Name & ")", False, "", False)
+            AppHelpers.LogError(Reflection.MethodBase.GetCurrentMethod.DeclaringType.Name & " (" & Reflection.MethodBase.GetCurrentMethod.Name & ")", False, "", False)
 
         End If
         Return issuccess
@@ -375,14 +375,14 @@ Public Class ProLicense : Implements IDisposable
                 LicenseStatusText = ErrorMessage
             End If
         End If
-        AppHelpers.ProgramLogNOSEND("License: Last status from Monitor: " & tmpLicResponse & " [Errors] = " & ErrorMessage, True, False)
+        AppHelpers.WriteLog("License: Last status from Monitor: " & tmpLicResponse & " [Errors] = " & ErrorMessage, True, False)
 
         ExpiryDateText = GetLicenseExpiryText()
         ' Stops the periodic checks after the session is released.
         tmrLicense.Enabled = False
         Exit Function
 ErrorHandler:
-        AppHelpers.ProgramLogError(Reflection.MethodBase.GetCurrentMethod.DeclaringType.Name & " (" & Reflection.MethodBase.GetCurrentMethod.Name & ")", False, "", False)
+        AppHelpers.LogError(Reflection.MethodBase.GetCurrentMethod.DeclaringType.Name & " (" & Reflection.MethodBase.GetCurrentMethod.Name & ")", False, "", False)
 
 
     End Function
@@ -407,8 +407,8 @@ ErrorHandler:
             sock.Initialize("YOUR_SOCKETTOOLS_RUNTIME_KEY")
             ' Settings are read on every call, so a changed host or port takes effect at the next
             ' check. Defaults are localhost and 1072.
-            MonitorIP = AppHelpers.GetSetting("Settings", "MonitorHost", "localhost")
-            MonitorPort = AppHelpers.GetSetting("Settings", "MonitorPort", "1072")
+            MonitorIP = AppHelpers.ReadSetting("Settings", "MonitorHost", "localhost")
+            MonitorPort = AppHelpers.ReadSetting("Settings", "MonitorPort", "1072")
             If MonitorIP = "" Or MonitorPort = "" Then
                 ErrorMessage = "Monitor IP or Monitor Port not set"
                 Return "Monitor IP or Monitor Port not set"
@@ -503,7 +503,7 @@ ErrorHandler:
                 _HasALicense = False
 
                 TMPLicenseText = " - Temporary License Disabled"
-                AppHelpers.ProgramLogNOSEND("License has been disabled due to connectivity issues to LorreRio Monitor. Once the connectivity has been resolved the license will automatically be enabled.", True, True)
+                AppHelpers.WriteLog("License has been disabled due to connectivity issues to LorreRio Monitor. Once the connectivity has been resolved the license will automatically be enabled.", True, True)
                 ResetLicenseErrors()
             Else
                 TMPLicenseText = " - " & TimeLeft(Expiration)

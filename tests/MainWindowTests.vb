@@ -1,18 +1,52 @@
 Imports System.Reflection
+Imports Microsoft.Win32
 
-''' <summary>The main window as the program's own start (My.MyApplication) creates it.</summary>
+''' <summary>The program's start: My.MyApplication opens the main window; /profile picks the settings key.</summary>
 Public Class MainWindowTests
 
     <Fact>
-    Public Sub StartPathOpensMainWindowWithItsEightToolbarButtons()
-        Dim app As New GaltaVia.My.MyApplication()
-        app.GetType().GetMethod("OnCreateMainForm", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(app, Nothing)
-        Dim main As Form = app.GetType().GetProperty("MainForm", BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public).GetValue(app)
+    Public Sub StartPathOpensMainWindowWithItsToolbarTitleAndFooter()
+        Ui.Run(Sub()
+                   Dim app As New GaltaVia.My.MyApplication()
+                   app.GetType().GetMethod("OnCreateMainForm", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(app, Nothing)
+                   Dim main As GaltaVia.frmMainNew = app.GetType().GetProperty("MainForm", BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public).GetValue(app)
+                   main.Show()
+                   Ui.Pump(1)
 
-        Assert.IsType(Of GaltaVia.frmMainNew)(main)
-        Dim captions = main.Controls.Find("pnlControl", False).Single().Controls.OfType(Of GaltaVia.AppButton)().Select(Function(b) b.Text).OrderBy(Function(t) t)
-        Assert.Equal({"Add Encoder", "Copy Encoder", "Delete Encoder", "Edit Encoder", "Log", "Settings", "Start All Encoders", "Stop All Encoders"}, captions)
-        main.Dispose()
+                   Dim captions = main.pnlControl.Controls.OfType(Of GaltaVia.AppButton)().Select(Function(b) b.Text).OrderBy(Function(t) t)
+                   Assert.Equal({"Add Encoder", "Copy Encoder", "Delete Encoder", "Edit Encoder", "Log", "Settings", "Start All Encoders", "Stop All Encoders"}, captions)
+                   Assert.StartsWith("LiveStream v4.12.2023.0901 [Not Licensed]", main.Text)
+                   Assert.True(Ui.Wait(Function() main.lblInformation.Text.Contains("You need a license")))
+                   Assert.Equal(main.pnlEncoders.Controls.Count.ToString(), main.lblEncoderCount.Text)
+                   main.MainEncoder.Dispose()
+                   main.Dispose()
+               End Sub)
     End Sub
+
+    <Fact>
+    Public Sub ProfileOptionPicksNumberedSettingsKeyAndNamedLog()
+        Dim folder As String = Path.GetDirectoryName(GetType(GaltaVia.frmMainNew).Assembly.Location)
+        Dim key As String = "SOFTWARE\LorreRio\LiveStream[3]\Settings"
+        Registry.CurrentUser.DeleteSubKeyTree("SOFTWARE\LorreRio\LiveStream[3]", False)
+        Using program As Process = Process.Start(New ProcessStartInfo("mono", """" & Path.Combine(folder, "GaltaVia.exe") & """ /profile:3-Studio") With {.UseShellExecute = False})
+            Try
+                Dim log As String = Path.Combine(folder, "Logs-LiveStream", Now.ToString("yyyy-MM-dd") & " " & Environment.MachineName.ToUpper() & " LorreRio LiveStream studio Event Log.log")
+                Dim until As Date = Now.AddSeconds(30)
+                Do Until File.Exists(log) AndAlso VersionIn(key) IsNot Nothing OrElse Now > until
+                    Threading.Thread.Sleep(200)
+                Loop
+                Assert.True(File.Exists(log), "no log file named for the profile")
+                Assert.Equal("41220230901", VersionIn(key))
+            Finally
+                program.Kill()
+            End Try
+        End Using
+    End Sub
+
+    Private Shared Function VersionIn(key As String) As Object
+        Using k As RegistryKey = Registry.CurrentUser.OpenSubKey(key)
+            Return k?.GetValue("Version")
+        End Using
+    End Function
 
 End Class

@@ -1,0 +1,79 @@
+Imports System.Reflection
+Imports System.Threading
+
+''' <summary>
+''' Runs test code on a thread of its own with a WinForms message loop, as the program's UI thread
+''' runs; Wait pumps messages so timers, BeginInvoke and worker progress arrive.
+''' </summary>
+Public Module Ui
+
+    Sub New()
+        ' Mono waits at exit for background workers to end, and the encoders' never do.
+        AddHandler AppDomain.CurrentDomain.ProcessExit, Sub() Environment.Exit(Environment.ExitCode)
+    End Sub
+
+    Public Sub Run(body As Action)
+        Dim failure As Exception = Nothing
+        Dim t As New Thread(Sub()
+                                SynchronizationContext.SetSynchronizationContext(New WindowsFormsSynchronizationContext())
+                                Try
+                                    body()
+                                Catch ex As Exception
+                                    failure = ex
+                                End Try
+                            End Sub)
+        t.SetApartmentState(ApartmentState.STA)
+        t.Start()
+        If Not t.Join(TimeSpan.FromMinutes(3)) Then Throw New TimeoutException("UI test did not finish")
+        If failure IsNot Nothing Then Throw New Exception(failure.Message, failure)
+    End Sub
+
+    ''' <summary>Pumps messages until the condition holds; False after the time-out.</summary>
+    Public Function Wait(condition As Func(Of Boolean), Optional seconds As Double = 10) As Boolean
+        Dim until As Date = Now.AddSeconds(seconds)
+        Do
+            Application.DoEvents()
+            If condition() Then Return True
+            Thread.Sleep(20)
+        Loop While Now < until
+        Return False
+    End Function
+
+    Public Sub Pump(seconds As Double)
+        Wait(Function() False, seconds)
+    End Sub
+
+    ''' <summary>Once a form of type T is shown (e.g. a modal dialog), runs action on it.</summary>
+    Public Sub WhenShown(Of T As Form)(action As Action(Of T))
+        Dim watcher As New Windows.Forms.Timer With {.Interval = 50}
+        AddHandler watcher.Tick, Sub()
+                                     Dim f As T = Application.OpenForms.OfType(Of T)().FirstOrDefault(Function(x) x.Visible)
+                                     If f Is Nothing Then Return
+                                     watcher.Stop()
+                                     action(f)
+                                 End Sub
+        watcher.Start()
+    End Sub
+
+    ''' <summary>Answers the next message box with the given result.</summary>
+    Public Sub AnswerMessageBox(result As DialogResult)
+        Dim watcher As New Windows.Forms.Timer With {.Interval = 50}
+        AddHandler watcher.Tick, Sub()
+                                     Dim f As Form = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(x) x.GetType().Name = "MessageBoxForm" AndAlso x.Visible)
+                                     If f Is Nothing Then Return
+                                     watcher.Stop()
+                                     f.DialogResult = result
+                                 End Sub
+        watcher.Start()
+    End Sub
+
+    ''' <summary>Raises a control's Click as a user's click does.</summary>
+    Public Sub Click(c As Control)
+        GetType(Control).GetMethod("OnClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(c, {EventArgs.Empty})
+    End Sub
+
+    Public Function Field(Of T)(owner As Object, name As String) As T
+        Return CType(owner.GetType().GetField(name, BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.IgnoreCase).GetValue(owner), T)
+    End Function
+
+End Module
