@@ -10,6 +10,8 @@ Public Module Ui
     Sub New()
         ' Mono waits at exit for background workers to end, and the encoders' never do.
         AddHandler AppDomain.CurrentDomain.ProcessExit, Sub() Environment.Exit(Environment.ExitCode)
+        ' The tests keep their settings apart from a user's.
+        AppHost.AppHelpers.RegistryPath = "SOFTWARE\LorreRio\LiveStreamTests"
     End Sub
 
     Public Sub Run(body As Action)
@@ -26,6 +28,26 @@ Public Module Ui
         t.Start()
         If Not t.Join(TimeSpan.FromMinutes(3)) Then Throw New TimeoutException("UI test did not finish")
         If failure IsNot Nothing Then Throw New Exception(failure.Message, failure)
+    End Sub
+
+    ''' <summary>Starts the main window as the program does (My.MyApplication), with fresh settings and encoder list.</summary>
+    Public Function StartProgram(Optional clean As Boolean = True) As GaltaVia.frmMainNew
+        If clean Then
+            Microsoft.Win32.Registry.CurrentUser.DeleteSubKeyTree(AppHost.AppHelpers.RegistryPath, False)
+            File.Delete(Path.Combine(AppHost.AppHelpers.ModuleSetting("Encoders"), "encoders.xml"))
+        End If
+        Dim app As New GaltaVia.My.MyApplication()
+        app.GetType().GetMethod("OnCreateMainForm", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(app, Nothing)
+        Dim main As GaltaVia.frmMainNew = app.GetType().GetProperty("MainForm", BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public).GetValue(app)
+        main.Show()
+        Pump(0.5)
+        Return main
+    End Function
+
+    ''' <summary>Closes the main window as the program does at exit, without the question.</summary>
+    Public Sub CloseProgram(main As GaltaVia.frmMainNew)
+        main.CloseProgramRoutine()
+        main.Dispose()
     End Sub
 
     ''' <summary>Pumps messages until the condition holds; False after the time-out.</summary>
