@@ -638,7 +638,7 @@ Catch_Exception:
                 wMyChan = BassEnc.BASS_Encode_Start(CastingMixer, MP3File, BASSEncode.BASS_ENCODE_NOHEAD Or BASSEncode.BASS_ENCODE_LIMIT, lolProc, IntPtr.Zero)
         End Select
 
-        If IsNothing(encNotify) Then BassEnc.BASS_Encode_SetNotify(wMyChan, encNotify, IntPtr.Zero)
+        If Not IsNothing(encNotify) Then BassEnc.BASS_Encode_SetNotify(wMyChan, encNotify, IntPtr.Zero)
 
         If StreamURL.Trim.StartsWith("0.0.0.0") Or StreamURL.Trim.StartsWith(":") Then
             CastInit = CBool(BassEnc.BASS_Encode_ServerInit(wMyChan, "0.0.0.0:" & AppHelpers.GetIPPort(StreamURL.Trim), 64000, 64000, BASSEncodeServer.BASS_ENCODE_SERVER_DEFAULT, Nothing, IntPtr.Zero))

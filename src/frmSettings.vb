@@ -203,7 +203,7 @@ Public Class frmSettings
                     Dim schedule As Boolean(,) = AppHelpers.ParseLogSchedule(value)
                     WeekdayGrid1.HoursString(Nothing, False) = String.Concat(Enumerable.Range(0, 168).Select(Function(i) If(schedule(i \ 24, i Mod 24), "1", "0")))
                 Case TypeOf entry.Key Is CheckEdit
-                    DirectCast(entry.Key, CheckEdit).Checked = CBool(value)
+                    DirectCast(entry.Key, CheckEdit).Checked = CStr(value) <> "" AndAlso CBool(value)
                 Case TypeOf entry.Key Is SpinEdit
                     DirectCast(entry.Key, SpinEdit).Value = CDec(Val(value))
                 Case TypeOf entry.Key Is TrackBarControl

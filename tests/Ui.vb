@@ -50,6 +50,30 @@ Public Module Ui
         main.Dispose()
     End Sub
 
+    ''' <summary>Adds an encoder through the Add Encoder dialog, as a user does.</summary>
+    Public Function AddEncoder(main As GaltaVia.frmMainNew, description As String, host As String, port As Integer, serverType As Integer, sid As String, password As String, Optional castAs As Integer = 0) As GaltaVia.ctlEncoder
+        WhenShown(Of GaltaVia.frmEncoder)(Sub(f)
+                                              f.txtDescription.Text = description
+                                              f.txtTitle.Text = description & " stream"
+                                              f.txtGenre.Text = "Test Genre"
+                                              f.txtStreamURL.Text = host
+                                              f.spnPort.Value = port
+                                              f.cboServerType.SelectedIndex = serverType
+                                              f.txtSID.Text = sid
+                                              f.txtPassword.Text = password
+                                              f.cboEncodeType.SelectedIndex = castAs
+                                              f.cboBitrate.Text = "128"
+                                              Click(f.cmdSave)
+                                          End Sub)
+        Click(main.cmdAdd)
+        Return main.pnlEncoders.Controls.OfType(Of GaltaVia.ctlEncoder)().Last()
+    End Function
+
+    ''' <summary>The program's log window lines, newest first.</summary>
+    Public Function LogLines() As String()
+        Return GaltaVia.My.MyProject.Forms.frmLog.lstLog.Items.Cast(Of String)().ToArray()
+    End Function
+
     ''' <summary>Pumps messages until the condition holds; False after the time-out.</summary>
     Public Function Wait(condition As Func(Of Boolean), Optional seconds As Double = 10) As Boolean
         Dim until As Date = Now.AddSeconds(seconds)

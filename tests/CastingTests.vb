@@ -1,0 +1,34 @@
+Imports GaltaVia
+
+''' <summary>Casting to a local Icecast server through an encoder row's switch, as a user starts it.</summary>
+Public Class CastingTests
+
+    <Fact>
+    Public Sub SwitchOnCastsMp3ToIcecastWithTitleAndStatsAndSwitchOffRemovesTheMount()
+        Using server As New Icecast(18000)
+            Ui.Run(Sub()
+                       Dim main As frmMainNew = Ui.StartProgram()
+                       Dim row As ctlEncoder = Ui.AddEncoder(main, "Studio One", "127.0.0.1", 18000, 2, "live", Icecast.Password)
+                       row.tglActive.IsOn = True
+                       Assert.True(Ui.Wait(Function() If(server.StatusJson(), "").Contains("/live"), 20), "the mount did not appear")
+                       Dim status As String = server.StatusJson()
+                       Assert.Contains("""server_name"":""Studio One stream""", status)
+                       Assert.Contains("""genre"":""Test Genre""", status)
+                       Assert.Contains("""bitrate"":128", status)
+                       Assert.True(Ui.Wait(Function() Ui.LogLines().Any(Function(l) l.Contains("Studio One Connected (127.0.0.1)")), 5))
+
+                       Dim mp3 As Byte() = server.Listen("/live", 4096)
+                       Assert.True(mp3.Length = 4096 AndAlso Enumerable.Range(0, 4000).Any(Function(i) mp3(i) = &HFF AndAlso (mp3(i + 1) And &HE0) = &HE0), "no MP3 frames")
+
+                       row.Encoder.SetTitle("Artist - Song")
+                       Assert.True(Ui.Wait(Function() server.StatusJson().Contains("""title"":""Artist - Song"""), 10))
+
+                       row.tglActive.IsOn = False
+                       Assert.True(Ui.Wait(Function() Not server.StatusJson().Contains("/live"), 15), "the mount stayed")
+                       Assert.False(Process.GetProcessesByName("lame").Any(), "an encoder process was left")
+                       Ui.CloseProgram(main)
+                   End Sub)
+        End Using
+    End Sub
+
+End Class

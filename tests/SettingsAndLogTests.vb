@@ -1,0 +1,50 @@
+Imports GaltaVia
+
+''' <summary>The Settings dialog, the log window and closing the main window.</summary>
+Public Class SettingsAndLogTests
+
+    <Fact>
+    Public Sub SettingsAreSavedAppliedAndComeBackWhenReopened()
+        Ui.Run(Sub()
+                   Dim main As frmMainNew = Ui.StartProgram()
+                   Ui.WhenShown(Of frmSettings)(Sub(f)
+                                                    f.barSilenceThreshold.Value = 30
+                                                    f.txtSilenceLength.Value = 9
+                                                    f.chkOnSilenceUseEmergency.Checked = True
+                                                    Ui.Click(f.cmdSave)
+                                                End Sub)
+                   Ui.Click(main.cmdSettings)
+                   Assert.Equal(9, main.MainEncoder.SilenceLength)
+                   Assert.Equal(CInt(30 / 100 * 32767), main.MainEncoder.SilenceThreshold)
+                   Assert.True(main.MainEncoder.SilenceDetection)
+
+                   Dim seen As String = Nothing
+                   Ui.WhenShown(Of frmSettings)(Sub(f)
+                                                    seen = f.barSilenceThreshold.Value & "|" & f.txtSilenceLength.Value & "|" & f.chkOnSilenceUseEmergency.Checked
+                                                    Ui.Click(f.cmdCancel)
+                                                End Sub)
+                   Ui.Click(main.cmdSettings)
+                   Assert.Equal("30|9|True", seen)
+                   Ui.CloseProgram(main)
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub LogWindowShowsTheProgramsMessagesAndClosingAsksFirst()
+        Ui.Run(Sub()
+                   Dim main As frmMainNew = Ui.StartProgram()
+                   Ui.Click(main.cmdLog)
+                   Dim log As frmLog = Application.OpenForms.OfType(Of frmLog)().Single()
+                   Assert.True(log.Visible)
+                   Assert.True(Ui.Wait(Function() log.lstLog.Items.Cast(Of String)().Any(Function(l) l.Contains("Version: 4.12.2023.0901"))))
+
+                   Ui.AnswerMessageBox(DialogResult.No)
+                   main.Close()
+                   Assert.True(main.Visible)
+                   Ui.AnswerMessageBox(DialogResult.Yes)
+                   main.Close()
+                   Assert.True(main.IsDisposed)
+               End Sub)
+    End Sub
+
+End Class
