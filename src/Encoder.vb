@@ -1379,7 +1379,7 @@ Catch_Exception:
 
                     If StatsServerType = 0 Then
                         Dim statsUri As New Uri("http://" & AppHelpers.EncodeURL(StatsStreamURL))
-                        Dim url As String = "http://" & statsUri.Authority & ":" & Val(AppHelpers.GetIPPort(StatsStreamURL)) & "/admin.cgi?mode=viewxml&page=1&sid=" & AppHelpers.GetDIR(StatsStreamURL, StatsServerType) & "&pass=" & StatsPassword
+                        Dim url As String = "http://" & statsUri.Host & ":" & Val(AppHelpers.GetIPPort(StatsStreamURL)) & "/admin.cgi?mode=viewxml&page=1&sid=" & AppHelpers.GetDIR(StatsStreamURL, StatsServerType) & "&pass=" & StatsPassword
                         WebData = DownloadString(url)
                         If WebData <> "" Then
                             Dim doc As New XmlDocument
@@ -1395,7 +1395,7 @@ Catch_Exception:
                         Using client As WebClient = New WebClient()
                             Dim statsUri As New Uri("http://" & AppHelpers.EncodeURL(StatsStreamURL))
                             Dim StreamPath As String = AppHelpers.GetDIR(StatsStreamURL, StatsServerType)
-                            Dim url As String = "http://" & statsUri.Authority & ":" & Val(AppHelpers.GetIPPort(StatsStreamURL)) & "/status-json.xsl" & If(StreamPath <> "", "?mount=/" & StreamPath, "")
+                            Dim url As String = "http://" & statsUri.Host & ":" & Val(AppHelpers.GetIPPort(StatsStreamURL)) & "/status-json.xsl" & If(StreamPath <> "", "?mount=/" & StreamPath, "")
                             WebData = client.DownloadString(url)
                             If WebData <> "" Then
                                 Dim body As XmlDocument = JsonConvert.DeserializeXmlNode(WebData)

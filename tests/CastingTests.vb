@@ -31,4 +31,30 @@ Public Class CastingTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub WrongPasswordAndStoppedServerShowTheirMessagesAndTheEncoderReconnects()
+        Ui.Run(Sub()
+                   Dim main As frmMainNew = Ui.StartProgram()
+                   Using server As New Icecast(18001)
+                       Dim wrong As ctlEncoder = Ui.AddEncoder(main, "Wrong Pass", "127.0.0.1", 18001, 2, "wrong", "not-the-password", castAs:=3)
+                       wrong.tglActive.IsOn = True
+                       Assert.True(Ui.Wait(Function() Ui.LogLines().Any(Function(l) l.Contains("Wrong Pass Couldn't Connect - Password invalid. Access denied.")), 10))
+                       wrong.tglActive.IsOn = False
+                   End Using
+                   Dim ogg As ctlEncoder = Ui.AddEncoder(main, "Ogg Stream", "127.0.0.1", 18001, 2, "ogg", Icecast.Password, castAs:=3)
+                   ogg.tglActive.IsOn = True
+                   Assert.True(Ui.Wait(Function() Ui.LogLines().Any(Function(l) l.Contains("Ogg Stream Couldn't Connect - Cannot connect to the server.")), 10))
+                   Using server As New Icecast(18001)
+                       Assert.True(Ui.Wait(Function() If(server.StatusJson(), "").Contains("/ogg"), 20), "no reconnect")
+                       Assert.Contains("application/ogg", server.StatusJson())
+                       Assert.Equal("OggS", Text.Encoding.ASCII.GetString(server.Listen("/ogg", 4)))
+                       Using listener As New Net.WebClient
+                           listener.OpenRead("http://127.0.0.1:18001/ogg")
+                           Assert.True(Ui.Wait(Function() ogg.CurrentListeners.Text = "1" AndAlso ogg.PeakListeners.Text <> "0", 40), "no listener statistics")
+                       End Using
+                   End Using
+                   Ui.CloseProgram(main)
+               End Sub)
+    End Sub
+
 End Class

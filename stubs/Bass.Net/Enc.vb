@@ -1,6 +1,6 @@
 ' Stand-in for Un4seen BASS.NET's BassEnc: encoding and casting do the real work. An encoder is the
 ' command-line program it names, run as a child process and fed 16-bit PCM on stdin at real-time pace
-' (a tone at the channel's level, silence when it is silent); with BASS_ENCODE_PCM it is a WAV file
+' (a tone at the channel's level, near-silence when it is silent); with BASS_ENCODE_PCM it is a WAV file
 ' writer. Its output goes to an Icecast or Shoutcast server as a source, or to listeners of its own.
 Imports System.Runtime.InteropServices
 
@@ -219,10 +219,11 @@ Namespace Un4seen.Bass.AddOn.Enc
             End Get
         End Property
 
-        ''' <summary>Real-time PCM while the channel plays: a 440 Hz tone at the channel's level.</summary>
+        ''' <summary>Real-time PCM while the channel plays: a 440 Hz tone at the channel's level, over a dither.</summary>
         Private Sub Feed()
             Dim clock As Stopwatch = Stopwatch.StartNew()
             Dim sent As Long = 0, phase As Long = 0
+            Dim noise As New Random()
             Dim bytesPerSecond As Integer = Freq * Chans * 2
             While Not _closing
                 Thread.Sleep(40)
@@ -234,18 +235,17 @@ Namespace Un4seen.Bass.AddOn.Enc
                 Dim due As Long = CLng(clock.Elapsed.TotalSeconds * bytesPerSecond) - sent
                 due -= due Mod (Chans * 2)
                 If due <= 0 Then Continue While
-                Dim level As Integer = Math.Min(32767, Engine.Level(Channel))
+                Dim level As Integer = Math.Min(32000, Engine.Level(Channel))
                 Dim block(CInt(due) - 1) As Byte
-                If level > 0 Then
-                    For i As Integer = 0 To block.Length - 1 Step Chans * 2
-                        Dim sample As Short = CShort(level * Math.Sin(2 * Math.PI * 440 * phase / Freq))
-                        For ch As Integer = 0 To Chans - 1
-                            block(i + ch * 2) = CByte(sample And &HFF)
-                            block(i + ch * 2 + 1) = CByte((sample >> 8) And &HFF)
-                        Next
-                        phase += 1
+                For i As Integer = 0 To block.Length - 1 Step Chans * 2
+                    ' Silence carries a dither of a few steps, as a real input's noise floor does.
+                    Dim sample As Short = CShort(level * Math.Sin(2 * Math.PI * 440 * phase / Freq) + noise.Next(-2, 3))
+                    For ch As Integer = 0 To Chans - 1
+                        block(i + ch * 2) = CByte(sample And &HFF)
+                        block(i + ch * 2 + 1) = CByte((sample >> 8) And &HFF)
                     Next
-                End If
+                    phase += 1
+                Next
                 sent += due
                 Try
                     If _wav IsNot Nothing Then
