@@ -316,9 +316,9 @@ PROC_ERR:
                 myEncoder.tglActive.IsOn = False
             Next
 
-        End If
+            MainEncoder.EncodersRunning = False
 
-        MainEncoder.EncodersRunning = False
+        End If
 
 PROC_ERR:
         AppHelpers.LogError(MethodBase.GetCurrentMethod().DeclaringType.Name & " (" & MethodBase.GetCurrentMethod().Name & ")", False, "", False)

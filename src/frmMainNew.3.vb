@@ -384,9 +384,8 @@ ErrorHandler:
             End If
         End If
 
-        ' The control server uses the same condition as meta capture, so both run or stop
-        ' together.
-        Dim useControlCaptureServer As Boolean = Val(AppHelpers.ReadSetting("Settings", "MetaCaptureOption", 0)) = 2 AndAlso CBool(AppHelpers.ReadSetting("Settings", "MetaCapture", 0))
+        ' The control server runs whenever a control port is set; 0 turns it off.
+        Dim useControlCaptureServer As Boolean = Val(AppHelpers.ReadSetting("Settings", "CtrlPort", "8050")) > 0
 
         If useControlCaptureServer Then
             If CInt(AppHelpers.ReadSetting("Settings", "CtrlPort", "8050")) <> SockServer.ServerPort Then

@@ -118,7 +118,7 @@ Handler:
 
                     Me.BeginInvoke(Sub()
                                        Me._currentMetadata = metaText
-                                       UpdateStatusDisplay(Nothing, Nothing)
+                                       UpdateMetaDisplay()
                                    End Sub)
 
                     _currentMetadata = metaText
@@ -164,12 +164,12 @@ Handler:
 
                         Dim MetaInfo As String = ""
                         If ReadSetting("Settings", "MetaFirstLine", 0) Then
-                            Dim fileLines = File.ReadLines(metaFile, System.Text.Encoding.UTF7)
+                            Dim fileLines = File.ReadLines(metaFile, System.Text.Encoding.UTF8)
                             If fileLines.Count > 0 Then
                                 MetaInfo = fileLines.ElementAtOrDefault(0)
                             End If
                         Else
-                            Dim allLines As String() = File.ReadAllLines(metaFile, System.Text.Encoding.UTF7)
+                            Dim allLines As String() = File.ReadAllLines(metaFile, System.Text.Encoding.UTF8)
                             For z As Integer = 0 To allLines.Count - 1 Step 1
                                 MetaInfo += allLines(z) & IIf(z < allLines.Count - 1, " - ", "")
                             Next
@@ -355,13 +355,13 @@ Handler:
                                 Dim StationCode As String = sCommand(1).Substring(0, sCommand(1).IndexOf("*"))
                                 Me.BeginInvoke(Sub()
                                                    For Each enc As ctlEncoder In pnlEncoders.Controls
-                                                       If enc.Name.ToUpper.StartsWith(StationCode) Then enc.tglActive.IsOn = True
+                                                       If enc.Encoder.Description.ToUpper.StartsWith(StationCode) Then enc.tglActive.IsOn = True
                                                    Next
                                                End Sub)
                             Else
                                 Me.BeginInvoke(Sub()
                                                    For Each enc As ctlEncoder In pnlEncoders.Controls
-                                                       If enc.Name.ToUpper = sCommand(1) Then enc.tglActive.IsOn = True
+                                                       If enc.Encoder.Description.ToUpper = sCommand(1) Then enc.tglActive.IsOn = True
                                                    Next
                                                End Sub)
                             End If
@@ -382,13 +382,13 @@ Handler:
                                 Dim StationCode As String = sCommand(1).Substring(0, sCommand(1).IndexOf("*"))
                                 Me.BeginInvoke(Sub()
                                                    For Each enc As ctlEncoder In pnlEncoders.Controls
-                                                       If enc.Name.ToUpper.StartsWith(StationCode) Then enc.tglActive.IsOn = False
+                                                       If enc.Encoder.Description.ToUpper.StartsWith(StationCode) Then enc.tglActive.IsOn = False
                                                    Next
                                                End Sub)
                             Else
                                 Me.BeginInvoke(Sub()
                                                    For Each enc As ctlEncoder In pnlEncoders.Controls
-                                                       If enc.Name.ToUpper = sCommand(1) Then enc.tglActive.IsOn = False
+                                                       If enc.Encoder.Description.ToUpper = sCommand(1) Then enc.tglActive.IsOn = False
                                                    Next
                                                End Sub)
                             End If

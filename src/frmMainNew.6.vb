@@ -43,6 +43,16 @@ Partial Public Class frmMainNew
     End Sub
 
     ''' <summary>
+    ''' Shows the title from the meta capture server and sends it to the running encoders.
+    ''' </summary>
+    Private Sub UpdateMetaDisplay()
+        UpdateStatusDisplay(Nothing, Nothing)
+        For Each row As ctlEncoder In pnlEncoders.Controls
+            If row.tglActive.IsOn AndAlso Not row.Encoder.DontSendMeta Then row.Encoder.MetaOverride = _currentMetadata
+        Next
+    End Sub
+
+    ''' <summary>
     ''' Stops and resets the meta and control servers; MetaCapture then starts them again.
     ''' </summary>
     Private Sub CloseInternetServerRoutine()

@@ -127,7 +127,7 @@ Public Class frmSettings
         AddRow(page, "Titles from", New ComboBoxEdit, "MetaCaptureOption", {"None", "A file", "The meta capture server"})
         AddRow(page, "", New CheckEdit, "MetaCapture", "Run the meta capture server")
         AddRow(page, "Meta capture port", New SpinEdit With {.Maximum = 65535, .Minimum = 1}, "MetaCapturePort")
-        AddRow(page, "Control port", New SpinEdit With {.Maximum = 65535, .Minimum = 1}, "CtrlPort")
+        AddRow(page, "Control port (0: off)", New SpinEdit With {.Maximum = 65535}, "CtrlPort")
         AddRow(page, "Separator", New TextEdit, "MetaCaptureSeparator")
         AddRow(page, "Order", New ComboBoxEdit, "MetaCapturePriority", {"Artist - Title", "Title - Artist"})
         AddRow(page, "Title file", New ButtonEdit, "MetaFile")

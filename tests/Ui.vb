@@ -1,6 +1,8 @@
 Imports System.Reflection
 Imports System.Threading
 
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
 ''' <summary>
 ''' Runs test code on a thread of its own with a WinForms message loop, as the program's UI thread
 ''' runs; Wait pumps messages so timers, BeginInvoke and worker progress arrive.
@@ -17,6 +19,11 @@ Public Module Ui
     Public Sub Run(body As Action)
         Dim failure As Exception = Nothing
         Dim t As New Thread(Sub()
+                                ' Mono's WinForms context posts to one control made on the first UI thread;
+                                ' each test's UI thread gets its own, as the program's single thread has.
+                                Dim marshal As New Control()
+                                marshal.CreateControl()
+                                GetType(WindowsFormsSynchronizationContext).GetField("invoke_control", BindingFlags.Static Or BindingFlags.NonPublic)?.SetValue(Nothing, marshal)
                                 SynchronizationContext.SetSynchronizationContext(New WindowsFormsSynchronizationContext())
                                 Try
                                     body()
@@ -31,11 +38,15 @@ Public Module Ui
     End Sub
 
     ''' <summary>Starts the main window as the program does (My.MyApplication), with fresh settings and encoder list.</summary>
-    Public Function StartProgram(Optional clean As Boolean = True) As GaltaVia.frmMainNew
+    Public Function StartProgram(Optional clean As Boolean = True, Optional settings As String = "") As GaltaVia.frmMainNew
         If clean Then
             Microsoft.Win32.Registry.CurrentUser.DeleteSubKeyTree(AppHost.AppHelpers.RegistryPath, False)
             File.Delete(Path.Combine(AppHost.AppHelpers.ModuleSetting("Encoders"), "encoders.xml"))
         End If
+        ' "Key=Value;Key=Value" in the "Settings" section, as the Settings dialog stores them.
+        For Each pair In settings.Split({";"c}, StringSplitOptions.RemoveEmptyEntries)
+            AppHost.AppHelpers.SaveSetting("Settings", pair.Split("="c)(0), pair.Substring(pair.IndexOf("="c) + 1))
+        Next
         Dim app As New GaltaVia.My.MyApplication()
         app.GetType().GetMethod("OnCreateMainForm", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(app, Nothing)
         Dim main As GaltaVia.frmMainNew = app.GetType().GetProperty("MainForm", BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public).GetValue(app)
@@ -72,6 +83,30 @@ Public Module Ui
     ''' <summary>The program's log window lines, newest first.</summary>
     Public Function LogLines() As String()
         Return GaltaVia.My.MyProject.Forms.frmLog.lstLog.Items.Cast(Of String)().ToArray()
+    End Function
+
+    ''' <summary>Sends a line to a local TCP port; the reply, or "" when none comes within 2 s.</summary>
+    Public Function Send(port As Integer, line As String) As String
+        Using client As New Net.Sockets.TcpClient("127.0.0.1", port)
+            client.ReceiveTimeout = 2000
+            Dim bytes As Byte() = Text.Encoding.UTF8.GetBytes(line & vbCrLf)
+            client.GetStream().Write(bytes, 0, bytes.Length)
+            Dim reply(1023) As Byte
+            Try
+                Return Text.Encoding.UTF8.GetString(reply, 0, client.GetStream().Read(reply, 0, reply.Length))
+            Catch ex As IOException
+                Return ""
+            End Try
+        End Using
+    End Function
+
+    ''' <summary>Sends a line from another thread while this one pumps messages; the reply.</summary>
+    Public Function SendWhilePumping(port As Integer, line As String) As String
+        Dim reply As String = Nothing
+        Dim sender As New Thread(Sub() reply = Send(port, line))
+        sender.Start()
+        Wait(Function() Not sender.IsAlive, 5)
+        Return reply
     End Function
 
     ''' <summary>Pumps messages until the condition holds; False after the time-out.</summary>

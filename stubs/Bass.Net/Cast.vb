@@ -43,7 +43,7 @@ Namespace Un4seen.Bass.AddOn.Enc
 
         Private Function Open(port As Integer) As Stream
             _client = New TcpClient()
-            If Not _client.ConnectAsync(Host, port).Wait(5000) Then Throw New SocketException(10060)
+            _client.Connect(Host, port)
             _client.SendTimeout = 10000
             _client.ReceiveTimeout = 5000
             Return _client.GetStream()
@@ -123,7 +123,7 @@ Namespace Un4seen.Bass.AddOn.Enc
         Private Function Request(path As String, Optional authorise As Boolean = False) As String
             Try
                 Using client As New TcpClient()
-                    If Not client.ConnectAsync(Host, Port).Wait(5000) Then Return Nothing
+                    client.Connect(Host, Port)
                     client.ReceiveTimeout = 5000
                     Dim s As Stream = client.GetStream()
                     WriteText(s, "GET " & path & " HTTP/1.0" & vbCrLf & "Host: " & Host & ":" & Port & vbCrLf & "User-Agent: Mozilla/5.0 (BASS)" & vbCrLf &

@@ -132,7 +132,7 @@ Namespace SocketTools
         Public Function Connect() As Boolean
             Try
                 _client = New TcpClient()
-                If Not _client.ConnectAsync(HostName, RemotePort).Wait(10000) Then Throw New SocketException(10060)
+                _client.Connect(HostName, RemotePort)
                 _client.ReceiveTimeout = 15000
                 _client.SendTimeout = 15000
                 _stream = _client.GetStream()

@@ -21,7 +21,7 @@ Namespace SocketTools
         Public Function Connect(host As String, port As Integer) As Boolean
             Try
                 _client = New TcpClient()
-                If Not _client.ConnectAsync(host, port).Wait(5000) Then Throw New SocketException(10060)
+                _client.Connect(host, port)
                 _client.ReceiveTimeout = 1000
                 Return True
             Catch ex As Exception
