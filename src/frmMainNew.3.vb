@@ -17,6 +17,9 @@ Partial Public Class frmMainNew
 
         ' Closes the previous hour's file before a new one is started.
         If _encoderHandle <> Nothing Then BassEnc.BASS_Encode_StopEx(_encoderHandle, True)
+        ' The previous file's mixer and split are freed, so each split leaves nothing behind.
+        If _mixerChannelHandle <> Nothing Then Bass.BASS_StreamFree(_mixerChannelHandle)
+        If _mainStreamHandle <> Nothing Then Bass.BASS_StreamFree(_mainStreamHandle)
 
         ' Trimming the trailing backslash means "D:\Logs" and "D:\Logs\" both give a single
         ' separator before the timestamp.

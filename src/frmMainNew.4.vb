@@ -380,7 +380,7 @@ L0:
         Static _leftDisplayLevel As Integer = 0
         Static _rightDisplayLevel As Integer = 0
 
-        If _leftLevel > _leftDisplayLevel Then
+        If CInt((_leftLevel / 32768.0) * 100.0) > _leftDisplayLevel Then
             ' The raw level is scaled to a percentage of 32768, so 16384 shows as 50. Otherwise
             ' the display falls by one on each call, giving a slow decay after a peak.
             _leftDisplayLevel = CInt((_leftLevel / 32768.0) * 100.0)
@@ -390,7 +390,7 @@ L0:
             _leftDisplayLevel = 0
         End If
 
-        If _rightLevel > _rightDisplayLevel Then
+        If CInt((_rightLevel / 32768.0) * 100.0) > _rightDisplayLevel Then
             _rightDisplayLevel = CInt((_rightLevel / 32768.0) * 100.0)
         ElseIf _rightDisplayLevel >= 0 Then
             _rightDisplayLevel -= 1

@@ -329,14 +329,14 @@ Handler:
                     Case "FILEPLAY"
 
                         If sCommand.Count > 1 Then
-                            Dim sFileName As String = Space_Pop(sCommand, " ", 1, -1)
+                            Dim sFileName As String = Space_Pop(isBuffer.Trim.Split(" "c), " ", 1, -1)
                             MainEncoder.PlayAnyFile(sFileName, False)
                         End If
 
                     Case "FILEPLAY_LOOP"
 
                         If sCommand.Count > 1 Then
-                            Dim sFileName As String = Space_Pop(sCommand, " ", 1, -1)
+                            Dim sFileName As String = Space_Pop(isBuffer.Trim.Split(" "c), " ", 1, -1)
                             MainEncoder.PlayAnyFile(sFileName, True)
                         End If
 
@@ -414,7 +414,7 @@ Handler:
 
     Private Sub OnMinuteTimerTick(sender As Object, e As EventArgs) Handles tmrLog.Tick
         Dim minutesToday As Integer = DateDiff(DateInterval.Minute, CDate(Now.Date & " 00:00:00"), Now)
-        If MixerChannel <> 0 And MixerChannelNoDsp <> 0 And (minutesToday Mod _deviceIndex = 0 And _lastTimerMinute <> minutesToday) Or _forceTimerTick Then
+        If MixerChannel <> 0 And MixerChannelNoDsp <> 0 And (_deviceIndex > 0 AndAlso minutesToday Mod _deviceIndex = 0 And _lastTimerMinute <> minutesToday) Or _forceTimerTick Then
             _lastTimerMinute = minutesToday
             _forceTimerTick = False
             StartLogging(_mixerChannelHandle <> 0)

@@ -18,6 +18,7 @@ Public Module Ui
 
     Public Sub Run(body As Action)
         Dim failure As Exception = Nothing
+        Dim lastLog As String() = {}
         Dim t As New Thread(Sub()
                                 ' Mono's WinForms context posts to one control made on the first UI thread;
                                 ' each test's UI thread gets its own, as the program's single thread has.
@@ -29,12 +30,13 @@ Public Module Ui
                                     body()
                                 Catch ex As Exception
                                     failure = ex
+                                    lastLog = LogLines().Take(12).ToArray()
                                 End Try
                             End Sub)
         t.SetApartmentState(ApartmentState.STA)
         t.Start()
         If Not t.Join(TimeSpan.FromMinutes(3)) Then Throw New TimeoutException("UI test did not finish")
-        If failure IsNot Nothing Then Throw New Exception(failure.Message, failure)
+        If failure IsNot Nothing Then Throw New Exception(failure.Message & vbLf & "Log: " & String.Join(vbLf, lastLog), failure)
     End Sub
 
     ''' <summary>Starts the main window as the program does (My.MyApplication), with fresh settings and encoder list.</summary>
