@@ -12,6 +12,7 @@ Public Module Ui
     Sub New()
         ' Mono waits at exit for background workers to end, and the encoders' never do.
         AddHandler AppDomain.CurrentDomain.ProcessExit, Sub() Environment.Exit(Environment.ExitCode)
+        ThreadPool.SetMinThreads(100, 100)
         ' The tests keep their settings apart from a user's.
         AppHost.AppHelpers.RegistryPath = "SOFTWARE\LorreRio\LiveStreamTests"
     End Sub
@@ -31,6 +32,9 @@ Public Module Ui
                                 Catch ex As Exception
                                     failure = ex
                                     lastLog = LogLines().Take(12).ToArray()
+                                    For Each main In Application.OpenForms.OfType(Of GaltaVia.frmMainNew)().ToList()
+                                        CloseProgram(main)
+                                    Next
                                 End Try
                             End Sub)
         t.SetApartmentState(ApartmentState.STA)

@@ -10,6 +10,14 @@ Namespace My
         Private instanceMutex As System.Threading.Mutex
 
         ''' <summary>
+        ''' Every encoder keeps several background workers asleep in loops, and Mono's thread pool adds
+        ''' threads slowly, so new work (starting a cast, a level update) would wait; a floor avoids it.
+        ''' </summary>
+        Private Sub MyApplication_StartupPool(sender As Object, e As StartupEventArgs) Handles Me.Startup
+            System.Threading.ThreadPool.SetMinThreads(100, 100)
+        End Sub
+
+        ''' <summary>
         ''' Ends the process once the main window has closed. Mono aborts background workers at exit
         ''' and waits for them, and the encoders' workers (On Error Resume Next loops) never end.
         ''' </summary>
