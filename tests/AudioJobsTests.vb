@@ -141,4 +141,18 @@ Public Class AudioJobsTests
                End Sub)
     End Sub
 
+    <Fact>
+    Public Sub MailForTheSqlServerQueueDoesNotStopTheProgramWhenThereIsNoServer()
+        Ui.Run(Sub()
+                   Un4seen.Bass.Bass.StandInCaptureLevel = 0
+                   Dim main As frmMainNew = Ui.StartProgram(settings:="EmailType=1;SilenceThreshold=10;SilenceLength=2;EmailSilence=1")
+                   Ui.AddEncoder(main, "Local", "", 18102, 2, "", "").tglActive.IsOn = True
+                   Assert.True(Ui.Wait(Function() Ui.LogLines().Any(Function(l) l.EndsWith("Silence Detected")), 60))
+                   Un4seen.Bass.Bass.StandInCaptureLevel = 20000
+                   Assert.True(Ui.Wait(Function() Ui.LogLines().Any(Function(l) l.EndsWith("Audio Detected")), 60))
+                   Un4seen.Bass.Bass.StandInCaptureLevel = 0
+                   Ui.CloseProgram(main)
+               End Sub)
+    End Sub
+
 End Class

@@ -47,4 +47,43 @@ Public Class SettingsAndLogTests
                End Sub)
     End Sub
 
+    <Fact>
+    Public Sub EmergencyDateAndOutputMonitorDialogsSaveAndTheMonitorPlays()
+        Ui.Run(Sub()
+                   Dim main As frmMainNew = Ui.StartProgram()
+                   Ui.WhenShown(Of frmSettings)(Sub(f)
+                                                    Ui.WhenShown(Of frmEmergencyFile)(Sub(d)
+                                                                                          d.spnValue.Value = -3
+                                                                                          d.rboIncrement.SelectedIndex = 1
+                                                                                          Ui.Click(d.SimpleButton1)
+                                                                                      End Sub)
+                                                    Ui.Click(f.cmdEmergencyDate)
+                                                    Ui.WhenShown(Of frmOutputMonitor)(Sub(d)
+                                                                                          d.cboDevices.SelectedIndex = 1
+                                                                                          d.chkEnable.Checked = True
+                                                                                          Ui.Click(d.cmdSave)
+                                                                                      End Sub)
+                                                    Ui.Click(f.cmdOutputMonitor)
+                                                    Assert.True(f.OutputMonitorSaved)
+                                                    Ui.Click(f.cmdSave)
+                                                End Sub)
+                   Ui.Click(main.cmdSettings)
+                   Assert.Equal("-3", AppHost.AppHelpers.ReadSetting("Settings", "EmergencyFileDateAdd", ""))
+                   Assert.Equal("1", AppHost.AppHelpers.ReadSetting("Settings", "EmergencyFileDateAddInterval", ""))
+                   Assert.Equal("Speakers (stand-in)", AppHost.AppHelpers.ReadSetting("Settings", "OutputMonitor", ""))
+                   Assert.NotEqual(0, Ui.Field(Of Integer)(main, "_checkCount"))
+
+                   Dim seen As String = Nothing
+                   Ui.WhenShown(Of frmEmergencyFile)(Sub(d)
+                                                         seen = d.spnValue.Value & "|" & d.rboIncrement.SelectedIndex
+                                                         Ui.Click(d.cmdSave)
+                                                     End Sub)
+                   Using dialog As New frmEmergencyFile
+                       dialog.ShowDialog()
+                   End Using
+                   Assert.Equal("-3|1", seen)
+                   Ui.CloseProgram(main)
+               End Sub)
+    End Sub
+
 End Class
