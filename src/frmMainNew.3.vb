@@ -10,7 +10,7 @@ Partial Public Class frmMainNew
     Private Sub StartLogging(Optional e As Boolean = False)
 
         If Not AppHelpers.IsDebugMode() Then
-            ' The error handler is installed only when NeedToRun is false; otherwise errors
+            ' The error handler is installed only when IsDebugMode is false; otherwise errors
             ' propagate to the caller.
             On Error GoTo ErrorHandler
         End If

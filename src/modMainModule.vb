@@ -11,7 +11,7 @@ Public Class LoggingClass
     Private strAppName As String = My.Computer.Name.ToUpper
     ''' <summary>
     ''' The date is part of the name, so each day's entries go to their own file, e.g. "yyyy-MM-dd
-    ''' MACHINE LorreRio LiveStream Title Event Log.log". The title part is left out when AppTitle
+    ''' MACHINE LorreRio LiveStream Title Event Log.log". The title part is left out when ProfileName
     ''' is empty.
     ''' </summary>
     Private LogFileName As String = DateTime.Now.ToString("yyyy-MM-dd") & " " & strAppName & " LorreRio LiveStream" & If(AppHelpers.ProfileName = "", "", " " & AppHelpers.ProfileName) & " Event Log.log"
