@@ -39,6 +39,9 @@ Public Class RemoteTests
                        command("START alpha")
                        Assert.True(Ui.Wait(Function() server.StatusJson().Contains("/a"), 15))
                        Assert.True(Ui.LogLines().Any(Function(l) l.Contains("Incoming Socket Command: HELLO WORLD")))
+                       command("SILENCEDETECTOR ON")
+                       Assert.True(Ui.Wait(Function() main.MainEncoder.SilenceDetection AndAlso main.MainEncoder.OnSilenceEmail, 5))
+                       Assert.Equal("1", AppHost.AppHelpers.ReadSetting("Settings", "OnSilenceEmergencyFile", ""))
                        Ui.CloseProgram(main)
                    End Sub)
         End Using

@@ -20,7 +20,6 @@ Namespace Un4seen.Bass.AddOn.Enc
 
     Public Enum BASSEncodeStats
         BASS_ENCODE_STATS_SHOUT = 0
-        BASS_ENCODE_STATS_ICE = 1
     End Enum
 
     Public Delegate Sub ENCODEPROC(handle As Integer, channel As Integer, buffer As IntPtr, length As Integer, user As IntPtr)
@@ -125,10 +124,6 @@ Namespace Un4seen.Bass.AddOn.Enc
             Dim j As EncoderJob = Job(handle)
             If j Is Nothing OrElse j.Cast Is Nothing Then Return False
             Return j.Cast.SetTitle(Encoding.UTF8.GetString(title))
-        End Function
-
-        Public Shared Function BASS_Encode_CastSetTitle(handle As Integer, title As String, url As String) As Boolean
-            Return BASS_Encode_CastSetTitle(handle, Encoding.UTF8.GetBytes(title), Nothing)
         End Function
 
         ''' <summary>Shoutcast's XML statistics; Nothing for an Icecast cast.</summary>
