@@ -13,16 +13,15 @@ Public Class LevelMonitor
 
     Private _client As TcpClient
 
-    ''' <summary>Connects when not connected; called on every level tick.</summary>
+    ''' <summary>Starts connecting unless connected or connecting; called on every level tick, so it never waits.</summary>
     Public Sub StartServer()
-        If _client IsNot Nothing AndAlso _client.Connected Then Return
-        StopServer()
-        Try
-            _client = New TcpClient()
-            If Not _client.ConnectAsync(MonitorMachine, CInt(Val(AppHelpers.ReadSetting("Settings", "MonitorPort", "1072")))).Wait(1000) Then StopServer()
-        Catch
-            StopServer()
-        End Try
+        If _client IsNot Nothing Then Return
+        Dim client As New TcpClient()
+        _client = client
+        client.ConnectAsync(MonitorMachine, CInt(Val(AppHelpers.ReadSetting("Settings", "MonitorPort", "1072")))).ContinueWith(
+            Sub(t)
+                If t.IsFaulted AndAlso _client Is client Then StopServer()
+            End Sub)
     End Sub
 
     Public Sub Send(level As String)
