@@ -50,8 +50,8 @@ Partial Public Class frmMainNew
         Dim chanCnt As Integer = 2
         Dim bits As Integer = 16
 
-        ' The mixer is always 44.1 kHz stereo; mono logs rely on the DOWNMIX flag below.
-        _mixerChannelHandle = BassMix.BASS_Mixer_StreamCreate(44100, 2, BASSFlag.BASS_DEFAULT)
+        ' The mixer runs at the log's rate, in stereo; mono logs rely on the DOWNMIX flag below.
+        _mixerChannelHandle = BassMix.BASS_Mixer_StreamCreate(logFrequency, 2, BASSFlag.BASS_DEFAULT)
 
         If logChans = 1 Then
             BassMix.BASS_Mixer_StreamAddChannel(_mixerChannelHandle, _mainStreamHandle, BASSFlag.BASS_MIXER_DOWNMIX)
@@ -128,13 +128,13 @@ Partial Public Class frmMainNew
 
                     ' The raw format flags (16 bits, 2 channels) must match what FP_16BIT and the
                     ' stereo mixer deliver. The output rate is set separately through --resample.
-                    _encoderHandle = BassEnc.BASS_Encode_Start(_mixerChannelHandle, "oggenc2.exe -Q --raw --raw-rate=" & AppHelpers.SampleRate & " --raw-chan=" & chanCnt & " --raw-bits=" & bits & " --resample " & logFrequency & IIf(logChans = 1, " --downmix", "") & " -b " & logBitrate & " - -o """ & logFilename & """", BASSEncode.BASS_ENCODE_NOHEAD Or BASSEncode.BASS_ENCODE_FP_16BIT, Nothing, IntPtr.Zero)
+                    _encoderHandle = BassEnc.BASS_Encode_Start(_mixerChannelHandle, "oggenc2.exe -Q --raw --raw-rate=" & logFrequency & " --raw-chan=" & chanCnt & " --raw-bits=" & bits & " --resample " & logFrequency & IIf(logChans = 1, " --downmix", "") & " -b " & logBitrate & " - -o """ & logFilename & """", BASSEncode.BASS_ENCODE_NOHEAD Or BASSEncode.BASS_ENCODE_FP_16BIT, Nothing, IntPtr.Zero)
 
                 Case 3
 
                     logFilename = AppHelpers.PrepareFilename(logFilename & ".opus")
 
-                    _encoderHandle = BassEnc.BASS_Encode_Start(_mixerChannelHandle, "opusenc.exe " & IIf(logChans = 1, " --downmix-mono", "") & "  --bitrate " & logBitrate & " --raw --raw-bits=" & bits & " --raw-rate=" & AppHelpers.SampleRate & " --raw-chan=" & chanCnt & " --ignorelength --raw-endianness 0 - """ & logFilename & """", BASSEncode.BASS_ENCODE_NOHEAD Or BASSEncode.BASS_ENCODE_FP_16BIT, Nothing, IntPtr.Zero)
+                    _encoderHandle = BassEnc.BASS_Encode_Start(_mixerChannelHandle, "opusenc.exe " & IIf(logChans = 1, " --downmix-mono", "") & "  --bitrate " & logBitrate & " --raw --raw-bits=" & bits & " --raw-rate=" & logFrequency & " --raw-chan=" & chanCnt & " --ignorelength --raw-endianness 0 - """ & logFilename & """", BASSEncode.BASS_ENCODE_NOHEAD Or BASSEncode.BASS_ENCODE_FP_16BIT, Nothing, IntPtr.Zero)
 
             End Select
 
