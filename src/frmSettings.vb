@@ -210,7 +210,7 @@ Public Class frmSettings
                     DirectCast(entry.Key, TrackBarControl).Value = CInt(Val(value))
                 Case entry.Key Is cboChannels
                     cboChannels.SelectedIndex = CInt(Val(value)) - 1
-                Case TypeOf entry.Key Is ComboBoxEdit AndAlso DirectCast(entry.Key, ComboBoxEdit).Properties.Items.Count > 0 AndAlso Not IsNumeric(DirectCast(entry.Key, ComboBoxEdit).Properties.Items(0))
+                Case StoresIndex(entry.Key)
                     DirectCast(entry.Key, ComboBoxEdit).SelectedIndex = CInt(Val(value))
                 Case Else
                     entry.Key.Text = CStr(value)
@@ -223,6 +223,12 @@ Public Class frmSettings
         _audioLoaded = AudioSettings()
         _tabs.SelectedIndex = 0
     End Sub
+
+    ''' <summary>A list of named choices (not numbers) stores the chosen index rather than its text.</summary>
+    Private Shared Function StoresIndex(editor As Control) As Boolean
+        Dim list As ComboBoxEdit = TryCast(editor, ComboBoxEdit)
+        Return list IsNot Nothing AndAlso list.Properties.Items.Count > 0 AndAlso Not IsNumeric(list.Properties.Items(0))
+    End Function
 
     ''' <summary>The defaults the program's readers use.</summary>
     Private Shared Function DefaultOf(key As String) As Object
@@ -269,7 +275,7 @@ Public Class frmSettings
                     value = DirectCast(entry.Key, TrackBarControl).Value
                 Case entry.Key Is cboChannels
                     value = cboChannels.SelectedIndex + 1
-                Case TypeOf entry.Key Is ComboBoxEdit AndAlso DirectCast(entry.Key, ComboBoxEdit).Properties.Items.Count > 0 AndAlso Not IsNumeric(DirectCast(entry.Key, ComboBoxEdit).Properties.Items(0))
+                Case StoresIndex(entry.Key)
                     value = Math.Max(0, DirectCast(entry.Key, ComboBoxEdit).SelectedIndex)
                 Case Else
                     value = entry.Key.Text
