@@ -111,9 +111,9 @@ Partial Class ctlEncoder
         Me.CurrentListeners.BackColor = System.Drawing.Color.Transparent
         Me.CurrentListeners.Font = New System.Drawing.Font("Arial", 20.25!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.CurrentListeners.ForeColor = System.Drawing.Color.WhiteSmoke
-        Me.CurrentListeners.Location = New System.Drawing.Point(618, 11)
+        Me.CurrentListeners.Location = New System.Drawing.Point(618, 8)
         Me.CurrentListeners.Name = "CurrentListeners"
-        Me.CurrentListeners.Size = New System.Drawing.Size(106, 27)
+        Me.CurrentListeners.Size = New System.Drawing.Size(106, 33)
         Me.CurrentListeners.TabIndex = 81
         Me.CurrentListeners.Text = "0"
         Me.CurrentListeners.TextAlign = System.Drawing.ContentAlignment.MiddleRight
@@ -124,9 +124,9 @@ Partial Class ctlEncoder
         Me.PeakListeners.BackColor = System.Drawing.Color.Transparent
         Me.PeakListeners.Font = New System.Drawing.Font("Arial", 20.25!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.PeakListeners.ForeColor = System.Drawing.Color.WhiteSmoke
-        Me.PeakListeners.Location = New System.Drawing.Point(730, 11)
+        Me.PeakListeners.Location = New System.Drawing.Point(730, 8)
         Me.PeakListeners.Name = "PeakListeners"
-        Me.PeakListeners.Size = New System.Drawing.Size(100, 27)
+        Me.PeakListeners.Size = New System.Drawing.Size(100, 33)
         Me.PeakListeners.TabIndex = 82
         Me.PeakListeners.Text = "0"
         Me.PeakListeners.TextAlign = System.Drawing.ContentAlignment.MiddleRight

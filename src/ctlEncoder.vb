@@ -165,6 +165,12 @@ Public Class ctlEncoder
 
     Private Sub ctlEncoder_Load(sender As Object, e As EventArgs) Handles Me.Load
         BackgroundColour = Me.BackColor
+        ' The listener figures start hidden because the switch starts off. They are hidden here, once
+        ' the row has its width, so that under Mono they still follow their right anchor.
+        lblCurrentListeners.Visible = tglActive.IsOn
+        lblPeakListeners.Visible = tglActive.IsOn
+        CurrentListeners.Visible = tglActive.IsOn
+        PeakListeners.Visible = tglActive.IsOn
     End Sub
     Private Sub ctlEncoder_Click(sender As Object, e As EventArgs) Handles Me.Click
         OnClickRow(sender, e)
@@ -260,11 +266,6 @@ Public Class ctlEncoder
 
         _ConnectionTimer.Interval = 250
         _ConnectionTimer.Enabled = False
-        ' The listener figures start hidden because the switch starts off.
-        lblCurrentListeners.Visible = tglActive.IsOn
-        lblPeakListeners.Visible = tglActive.IsOn
-        CurrentListeners.Visible = tglActive.IsOn
-        PeakListeners.Visible = tglActive.IsOn
 
         IconBackgroundWorker.WorkerSupportsCancellation = True
         IconBackgroundWorker.WorkerReportsProgress = True

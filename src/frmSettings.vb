@@ -156,8 +156,8 @@ Public Class frmSettings
     End Sub
 
     Private Function AddPage(caption As String) As Control
-        Dim page As New DevExpress.XtraTab.XtraTabPage With {.Text = caption}
-        Dim table As New TableLayoutPanel With {.Dock = DockStyle.Fill, .ColumnCount = 2, .AutoScroll = True, .Padding = New Padding(8)}
+        Dim page As New DevExpress.XtraTab.XtraTabPage With {.Text = caption, .AutoScroll = True}
+        Dim table As New TableLayoutPanel With {.Dock = DockStyle.Top, .AutoSize = True, .ColumnCount = 2, .Padding = New Padding(8)}
         table.ColumnStyles.Add(New ColumnStyle(SizeType.Absolute, 170))
         table.ColumnStyles.Add(New ColumnStyle(SizeType.Percent, 100))
         page.Controls.Add(table)

@@ -51,6 +51,7 @@ Public Class CastingTests
                        Using listener As New Net.WebClient
                            listener.OpenRead("http://127.0.0.1:18001/ogg")
                            Assert.True(Ui.Wait(Function() ogg.CurrentListeners.Text = "1" AndAlso ogg.PeakListeners.Text <> "0", 40), "no listener statistics")
+                           Assert.InRange(ogg.PeakListeners.Right, 0, ogg.Width)
                        End Using
                    End Using
                    Ui.CloseProgram(main)

@@ -62,6 +62,7 @@ Namespace Un4seen.Bass.Misc
         End Function
 
         Protected Function Quoted(path As String) As String
+            If IO.Path.DirectorySeparatorChar = "/"c Then path = path.Replace("\"c, "/"c)
             Return """" & path & """"
         End Function
     End Class

@@ -371,6 +371,7 @@ Namespace DevExpress.XtraEditors
         Public ReadOnly Property Properties As RepositoryItemSpinEdit
         Public Shadows Property Value As Decimal
             Get
+                ValidateEditText() ' takes in typed text, which Mono leaves out of Value until it is validated
                 Return MyBase.Value
             End Get
             Set(value As Decimal)
