@@ -45,29 +45,13 @@ Namespace SocketTools
 
         Public Function Start() As Boolean
             Try
-                _listener = New TcpListener(IPAddress.Parse(ServerAddress), ServerPort)
-                _listener.Start()
+                _listener = Listening.Listen(ServerAddress, ServerPort, AddressOf Serve)
             Catch
                 _listener = Nothing
                 Return False
             End Try
-            Dim accepter As New Thread(AddressOf AcceptClients) With {.IsBackground = True}
-            accepter.Start(_listener)
             Return True
         End Function
-
-        Private Sub AcceptClients(state As Object)
-            Dim listener As TcpListener = state
-            Try
-                Do
-                    Dim client As TcpClient = listener.AcceptTcpClient()
-                    Dim worker As New Thread(Sub() Serve(client)) With {.IsBackground = True}
-                    worker.Start()
-                Loop
-            Catch
-                ' The listener was stopped.
-            End Try
-        End Sub
 
         Private Sub Serve(client As TcpClient)
             Using client

@@ -57,35 +57,24 @@ Namespace SocketTools
 
         Public Function Start(address As String, port As Integer, backlog As Integer) As Boolean
             Try
-                _listener = New TcpListener(IPAddress.Parse(address), port)
-                _listener.Start(Math.Max(1, Math.Min(backlog, 100)))
+                _listener = Listening.Listen(address, port, AddressOf AddClient, Math.Max(1, Math.Min(backlog, 100)))
             Catch ex As Exception
                 _listener = Nothing
                 _LastErrorString = ex.Message
                 Return False
             End Try
             _ServerHandle = Interlocked.Increment(_nextHandle)
-            Dim accepter As New Thread(AddressOf AcceptClients) With {.IsBackground = True}
-            accepter.Start(_listener)
             Return True
         End Function
 
-        Private Sub AcceptClients(state As Object)
-            Dim listener As TcpListener = state
-            Try
-                Do
-                    Dim c As New Client With {.Socket = listener.AcceptTcpClient()}
-                    Dim handle As Integer = Interlocked.Increment(_nextHandle)
-                    SyncLock AllClients
-                        AllClients(handle) = c
-                        _mine.Add(handle)
-                    End SyncLock
-                    Dim reader As New Thread(Sub() ReadClient(handle, c)) With {.IsBackground = True}
-                    reader.Start()
-                Loop
-            Catch
-                ' The listener was stopped.
-            End Try
+        Private Sub AddClient(socket As TcpClient)
+            Dim c As New Client With {.Socket = socket}
+            Dim handle As Integer = Interlocked.Increment(_nextHandle)
+            SyncLock AllClients
+                AllClients(handle) = c
+                _mine.Add(handle)
+            End SyncLock
+            ReadClient(handle, c)
         End Sub
 
         Private Sub ReadClient(handle As Integer, c As Client)
@@ -178,4 +167,25 @@ Namespace SocketTools
             [Stop]()
         End Sub
     End Class
+
+    Friend Module Listening
+        ''' <summary>Listens on address:port and hands each client to serve, on a thread of its own, until the listener is stopped.</summary>
+        Friend Function Listen(address As String, port As Integer, serve As Action(Of TcpClient), Optional backlog As Integer = SocketOptionName.MaxConnections) As TcpListener
+            Dim listener As New TcpListener(IPAddress.Parse(address), port)
+            listener.Start(backlog)
+            Dim accepter As New Thread(Sub()
+                                           Try
+                                               Do
+                                                   Dim client As TcpClient = listener.AcceptTcpClient()
+                                                   Dim worker As New Thread(Sub() serve(client)) With {.IsBackground = True}
+                                                   worker.Start()
+                                               Loop
+                                           Catch
+                                               ' The listener was stopped.
+                                           End Try
+                                       End Sub) With {.IsBackground = True}
+            accepter.Start()
+            Return listener
+        End Function
+    End Module
 End Namespace
