@@ -420,12 +420,16 @@ Catch_Exception:
     End Sub
 
     ''' <summary>
-    ''' Casting stops before anything else because the encoder feeds from mixers freed here.
-    ''' BASS_Free comes last since it releases every remaining channel.
+    ''' Casting stops before anything else because the encoder feeds from mixers freed here; the
+    ''' timers and the stats worker stop next. BASS_Free comes last since it releases every
+    ''' remaining channel.
     ''' </summary>
     Public Sub DisposeProc()
         If Not AppHelpers.IsDebugMode() Then On Error GoTo Catch_Exception
         StopCasting()
+        DisableTimers()
+        tmrMetaDelay.Enabled = False
+        bkgStats.CancelAsync()
         If TestToneChan <> 0 Then
             StopSampleTone()
             BassMix.BASS_Mixer_ChannelRemove(TestToneChan)
@@ -563,7 +567,7 @@ Catch_Exception:
                 MP3File = "ffmpeg-lite.exe -loglevel -8 -f s16le -ac " & Channels & " -ar " & Frequency & " -i - -f adts -b:a " & Bitrate & "k  -c:a libfdk_aac " & cutoff & "-profile:a aac_he" & version & " -"
                 Encodeas = BassEnc.BASS_ENCODE_TYPE_AAC
             Case _CastAs.OGG
-                MP3File = "oggenc2.exe -Q " & If(Channels = 1, "--downmix ", "") & "--ignorelength -r --raw-rate=" & Frequency & "  --raw-chan=2 --raw-bits=" & Bits & " -b " & Bitrate & " -"
+                MP3File = "oggenc2.exe -Q " & If(Channels = 1, "--downmix ", "") & "--ignorelength -r --raw-rate=" & Frequency & "  --raw-chan=" & Channels & " --raw-bits=" & Bits & " -b " & Bitrate & " -"
                 Encodeas = BassEnc.BASS_ENCODE_TYPE_OGG
             Case _CastAs.OPUS
                 MP3File = "opusenc.exe  " & If(Channels = 1, "--downmix-mono ", "") &
@@ -701,6 +705,7 @@ Catch_Exception:
         Return CastInit
 
 Catch_Exception:
+        CastStarting = 0
         AppHelpers.LogError(MethodBase.GetCurrentMethod().DeclaringType.Name & " (" & MethodBase.GetCurrentMethod().Name & ")", False, "", False)
     End Function
 
@@ -1434,6 +1439,8 @@ Catch_Exception:
             ' On failure this returns the exception text, not an empty string. The caller's XML
             ' load then throws, and that is caught by its own handler.
             Return ex.Message
+        Finally
+            client.Dispose()
         End Try
         ' Only "\n" is removed, so carriage returns stay in the text.
         DownloadData = Regex.Replace(DownloadData, "\n", "")

@@ -339,7 +339,6 @@ Err1:   AppHelpers.LogError(System.Reflection.MethodBase.GetCurrentMethod().Decl
             .WriteComment("XML Database.")
             .WriteStartElement("Data")
             For Each ctrl As ctlEncoder In pnlEncoders.Controls
-                ctrl.Encoder.LogPath = "c:\temp"
                 .WriteStartElement("Encoder")
                 Dim fields = ctrl.Encoder.GetType().GetFields(System.Reflection.BindingFlags.Instance Or System.Reflection.BindingFlags.Public)
                 For Each fld As System.Reflection.FieldInfo In fields

@@ -34,7 +34,7 @@ Public Class HTTPServer
             .MultiUser = False
             .LockFiles = False
             .Restricted = False
-            .ReadOnly = False
+            .ReadOnly = True
             .HiddenFiles = False
             .CacheTime = 0
             If .Start() = False Then

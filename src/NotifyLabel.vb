@@ -86,6 +86,8 @@ Public Class NotifyLabel
         ' Both gradient colours are the same, which gives a solid fill.
         Dim br As LinearGradientBrush = New LinearGradientBrush(Me.ClientRectangle, Me.mNotifyBackColor, Me.mNotifyBackColor, LinearGradientMode.Horizontal)
         g.FillPath(br, path)
+        br.Dispose()
+        path.Dispose()
 
         ' The outline is drawn after the fill so the white border sits on top of it.
         g.DrawLine(pen, baseRect.Left + radius.Width \ 2, baseRect.Top, baseRect.Right - radius.Width \ 2, baseRect.Top)
@@ -114,6 +116,8 @@ Public Class NotifyLabel
         If h > d Then
             h = d
         End If
-        DrawRoundRectangle(sender, e.Graphics, New Pen(Color.White, Me.mBorderWidth), DisplayRectangle(sender), New Size(d, h))
+        Using border As New Pen(Color.White, Me.mBorderWidth)
+            DrawRoundRectangle(sender, e.Graphics, border, DisplayRectangle(sender), New Size(d, h))
+        End Using
     End Sub
 End Class

@@ -395,7 +395,7 @@ Public Class WeekdayGrid
             Using _FntWeekdaysText As New Font("Arial", 8, FontStyle.Bold)
                 ' Only the time of day is used, to build hour labels from midnight onward.
                 Dim _dt As Date = CDate("1970-1-1 00:00:00")
-                For _x As Single = 0 To usableGridWidth Step hourWidth
+                For _x As Single = 0 To usableGridWidth - hourWidth Step hourWidth
                     ' With AM/PM designators, 1 AM gives "1A" and 10 AM gives "10". Otherwise the
                     ' labels are "00" to "23".
                     Dim _str As String = _dt.ToString(If(ampm, "ht", "HH")).Substring(0, 2)
@@ -405,7 +405,7 @@ Public Class WeekdayGrid
                 Next
 
                 _day = 1
-                For _y As Single = _fullHourRowHeight To usableGridHeight Step daysHeight
+                For _y As Single = _fullHourRowHeight To _fullHourRowHeight + usableGridHeight Step daysHeight
                     ' Floating steps can yield an eighth row position, so labels stop after seven
                     ' days.
                     If _day < 8 Then
@@ -422,7 +422,9 @@ Public Class WeekdayGrid
         If _SelectionRectangle IsNot Nothing Then
             Using firstRect As New SolidBrush(Color.FromArgb(20, 255, 255, 255))
                 e.Graphics.FillRectangle(firstRect, _SelectionRectangle.Value)
-                e.Graphics.DrawRectangle(New Pen(Color.FromArgb(100, 255, 255, 255), 1), Rectangle.Round(_SelectionRectangle.Value))
+                Using outline As New Pen(Color.FromArgb(100, 255, 255, 255), 1)
+                    e.Graphics.DrawRectangle(outline, Rectangle.Round(_SelectionRectangle.Value))
+                End Using
             End Using
         End If
     End Sub
@@ -560,7 +562,9 @@ Public Class WeekdayGrid
     Public Function AMPM() As Boolean
         On Error Resume Next
         ' True when the current time's default text contains the culture's AM or PM designator.
-        Return Now.ToString.Contains(Globalization.CultureInfo.CurrentCulture.DateTimeFormat.AMDesignator) Or Now.ToString.Contains(Globalization.CultureInfo.CurrentCulture.DateTimeFormat.PMDesignator)
+        With Globalization.CultureInfo.CurrentCulture.DateTimeFormat
+            Return (.AMDesignator <> "" AndAlso Now.ToString.Contains(.AMDesignator)) Or (.PMDesignator <> "" AndAlso Now.ToString.Contains(.PMDesignator))
+        End With
     End Function
 #End Region
 
@@ -688,6 +692,7 @@ Public Module BitmapExtensions
 
                     'now draw the image 
                     g.DrawImage(ret, _Rectangle, 0, 0, ret.Width, ret.Height, GraphicsUnit.Pixel, imageAttributes)
+                    imageAttributes.Dispose()
                 End Using
             End If
         End If

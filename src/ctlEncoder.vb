@@ -184,15 +184,17 @@ Public Class ctlEncoder
             ' This draws a faint light gradient 8 px deep along the top edge and a darker one
             ' along the bottom.
             Using Shadow = New LinearGradientBrush(New Rectangle(0, 0, ShadowSize, ShadowSize), Color.FromArgb(25, 255, 255, 255), Color.FromArgb(0, 255, 255, 255), 90.0F)
-                e.Graphics.FillRectangle(Shadow, New Rectangle(0, 0, e.ClipRectangle.Width, ShadowSize))
+                e.Graphics.FillRectangle(Shadow, New Rectangle(0, 0, Me.Width, ShadowSize))
             End Using
 
-            Using Shadow = New LinearGradientBrush(New Rectangle(0, e.ClipRectangle.Height - ShadowSize, e.ClipRectangle.Width, ShadowSize), Color.FromArgb(0, 0, 0, 0), Color.FromArgb(100, 0, 0, 0), 90.0F)
-                e.Graphics.FillRectangle(Shadow, New Rectangle(0, e.ClipRectangle.Height - ShadowSize, e.ClipRectangle.Width, ShadowSize))
+            Using Shadow = New LinearGradientBrush(New Rectangle(0, Me.Height - ShadowSize, Me.Width, ShadowSize), Color.FromArgb(0, 0, 0, 0), Color.FromArgb(100, 0, 0, 0), 90.0F)
+                e.Graphics.FillRectangle(Shadow, New Rectangle(0, Me.Height - ShadowSize, Me.Width, ShadowSize))
             End Using
 
             ' A 1 px line on the last row of pixels separates stacked rows.
-            e.Graphics.DrawLine(New Pen(ColorTranslator.FromHtml("#282828"), 1), New Point(0, Me.Height - 1), New Point(Me.Width, Me.Height - 1))
+            Using linePen As New Pen(ColorTranslator.FromHtml("#282828"), 1)
+                e.Graphics.DrawLine(linePen, New Point(0, Me.Height - 1), New Point(Me.Width, Me.Height - 1))
+            End Using
 
         Catch ex As Exception
             AppHelpers.LogError(MethodBase.GetCurrentMethod().DeclaringType.Name & " (" & System.Reflection.MethodBase.GetCurrentMethod().Name & ")", False, "", False)

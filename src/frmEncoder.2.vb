@@ -96,7 +96,7 @@ Partial Public Class frmEncoder
         If Val(AppHost.AppHelpers.ReadSetting("Settings", "ASIOChannel2", "0")) < cboRight.Properties.Items.Count Then
             cboRight.SelectedIndex = CInt(Val(AppHost.AppHelpers.ReadSetting("Settings", "ASIOChannel2", "")))
         End If
-        If cboDevices.Properties.Items.Count >= -1 Then cboDevices.SelectedIndex = 0
+        If cboDevices.Properties.Items.Count > 0 Then cboDevices.SelectedIndex = 0
 
 
     End Sub

@@ -108,10 +108,11 @@ Partial Public Class frmEncoder
 
         Dim sChar As String = ""
 
-        ' A blank SID adds no separator, so the URL ends at the port, for example "host:8000".
+        ' A blank SID, or ShoutCast 1, adds no separator, so the URL ends at the port, for example
+        ' "host:8000".
         If txtSID.Text.Trim <> "" Then
             Select Case cboServerType.SelectedIndex
-                Case 0, 1
+                Case 1
                     sChar = ","
                 Case 2 ' V2
                     sChar = "/"
@@ -353,7 +354,9 @@ Partial Public Class frmEncoder
     End Sub
     Private Sub DrawSeparatorLine(sender As Object, e As PaintEventArgs) Handles Me.Paint
         ' Draws a 1-pixel line across the top edge of the form.
-        e.Graphics.DrawLine(New Pen(ColorTranslator.FromHtml("#929292"), 1), New Point(0, 0), New Point(sender.Width, 0))
+        Using linePen As New Pen(ColorTranslator.FromHtml("#929292"), 1)
+            e.Graphics.DrawLine(linePen, New Point(0, 0), New Point(sender.Width, 0))
+        End Using
 
     End Sub
     Private Sub SyncNavPageIndex(sender As Object, e As EventArgs) Handles lstLog.SelectedIndexChanged

@@ -29,7 +29,6 @@ ErrHandler:
 
     Public Sub InvokeUpdateLogWindow(ByVal sPos As Integer, ByVal sText As String)
         On Error GoTo ErrHandler
-        MsgBox(sText)
         ' BeginInvoke queues this on the UI thread and returns at once, so errors inside the
         ' lambda escape this method's handler.
         Me.BeginInvoke(New Action(Sub()

@@ -233,8 +233,8 @@ ErrorHandler:
                     For Each d As String In setList
                         If d.Trim <> "" Then
                             Dim dd() As String = d.Split(Chr(1))
-                            ' At least three fields are required; shorter records are dropped.
-                            If dd.Count - 1 > 1 Then
+                            ' At least two fields are required; shorter records are dropped.
+                            If dd.Count - 1 > 0 Then
                                 ' A numeric first field is the enabled flag, followed by name,
                                 ' filename and an optional fourth field for the type.
                                 If IsNumeric(dd(0)) Then
@@ -247,7 +247,7 @@ ErrorHandler:
                                 Else
                                     ' Records without a flag hold name and filename only and are
                                     ' always enabled.
-                                    Dim groupName As String = AppHelpers.GetDspGroup(dd(2))
+                                    Dim groupName As String = AppHelpers.GetDspGroup(dd(1))
                                     checkDSPForm.Items.Add(New DSPInfo(groupName, If(groupName <> "", "(" & groupName & ") ", "") & dd(0), dd(1)), True)
                                 End If
                             End If

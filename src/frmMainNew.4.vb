@@ -179,8 +179,8 @@ L0:
             End If
         End If
 
-        pnlEncoders.Show()
 L0:
+        pnlEncoders.Show()
         AppHelpers.LogError(System.Reflection.MethodBase.GetCurrentMethod().DeclaringType.Name & " (" & System.Reflection.MethodBase.GetCurrentMethod().Name & ")", False, "", False)
     End Sub
 
@@ -322,8 +322,10 @@ L0:
             e.Graphics.FillRectangle(bottom, New Rectangle(0, goalHeight - targetPixels, goalWidth, targetPixels))
         End Using
 
-        e.Graphics.DrawLine(New Pen(ColorTranslator.FromHtml("#404040"), 1), New Point(0, 0), New Point(goalWidth, 0))
-        e.Graphics.DrawLine(New Pen(ColorTranslator.FromHtml("#404040"), 1), New Point(0, goalHeight - 1), New Point(goalWidth, goalHeight - 1))
+        Using edge As New Pen(ColorTranslator.FromHtml("#404040"), 1)
+            e.Graphics.DrawLine(edge, New Point(0, 0), New Point(goalWidth, 0))
+            e.Graphics.DrawLine(edge, New Point(0, goalHeight - 1), New Point(goalWidth, goalHeight - 1))
+        End Using
 L0:
         AppHelpers.LogError(System.Reflection.MethodBase.GetCurrentMethod().DeclaringType.Name & " (" & System.Reflection.MethodBase.GetCurrentMethod().Name & ")", False, "", False)
     End Sub
@@ -335,11 +337,13 @@ L0:
 
         AppHelpers.PaintGradient(sender, e, ColorTranslator.FromHtml("#171717"), ColorTranslator.FromHtml("#272727"))
 
-        e.Graphics.DrawLine(New Pen(ColorTranslator.FromHtml("#404040"), 1), New Point(0, 0), New Point(sender.Width, 0))
-        ' Two adjacent lines, 25 and 24 px left of the icon, form a two-tone divider inset 6 px
-        ' top and bottom.
-        e.Graphics.DrawLine(New Pen(ColorTranslator.FromHtml("#303030"), 1), New Point(pctIcon.Left - 25, 6), New Point(pctIcon.Left - 25, sender.height - 6))
-        e.Graphics.DrawLine(New Pen(ColorTranslator.FromHtml("#404040"), 1), New Point(pctIcon.Left - 24, 6), New Point(pctIcon.Left - 24, sender.height - 6))
+        Using light As New Pen(ColorTranslator.FromHtml("#404040"), 1), dark As New Pen(ColorTranslator.FromHtml("#303030"), 1)
+            e.Graphics.DrawLine(light, New Point(0, 0), New Point(sender.Width, 0))
+            ' Two adjacent lines, 25 and 24 px left of the icon, form a two-tone divider inset 6 px
+            ' top and bottom.
+            e.Graphics.DrawLine(dark, New Point(pctIcon.Left - 25, 6), New Point(pctIcon.Left - 25, sender.height - 6))
+            e.Graphics.DrawLine(light, New Point(pctIcon.Left - 24, 6), New Point(pctIcon.Left - 24, sender.height - 6))
+        End Using
 L0:
         AppHelpers.LogError(System.Reflection.MethodBase.GetCurrentMethod().DeclaringType.Name & " (" & System.Reflection.MethodBase.GetCurrentMethod().Name & ")", False, "", False)
     End Sub
@@ -384,7 +388,7 @@ L0:
             ' The raw level is scaled to a percentage of 32768, so 16384 shows as 50. Otherwise
             ' the display falls by one on each call, giving a slow decay after a peak.
             _leftDisplayLevel = CInt((_leftLevel / 32768.0) * 100.0)
-        ElseIf _leftDisplayLevel >= 0 Then
+        ElseIf _leftDisplayLevel > 0 Then
             _leftDisplayLevel -= 1
         Else
             _leftDisplayLevel = 0
@@ -392,7 +396,7 @@ L0:
 
         If CInt((_rightLevel / 32768.0) * 100.0) > _rightDisplayLevel Then
             _rightDisplayLevel = CInt((_rightLevel / 32768.0) * 100.0)
-        ElseIf _rightDisplayLevel >= 0 Then
+        ElseIf _rightDisplayLevel > 0 Then
             _rightDisplayLevel -= 1
         Else
             _rightDisplayLevel = 0

@@ -45,7 +45,7 @@ Handler:
         If g_Licensed = True Then
 
             'maintenance jobs
-            For StartMaintenanceAt As Integer = 0 To 23
+            For StartMaintenanceAt As Integer = 0 To 23 Step 4
 
                 If Now.Hour = StartMaintenanceAt And Now.Minute = 1 Then
 
@@ -58,7 +58,6 @@ Handler:
 
                 End If
 
-                StartMaintenanceAt += 4
             Next
 
         End If

@@ -17,6 +17,7 @@ Public Class EncoderListTests
                                                    f.spnPort.Value = 8000
                                                    f.cboServerType.SelectedIndex = 2
                                                    f.txtSID.Text = "live"
+                                                   f.txtLogPath.Text = "D:\Logs"
                                                    Ui.Click(f.cmdSave)
                                                End Sub)
                    Ui.Click(main.cmdAdd)
@@ -25,16 +26,21 @@ Public Class EncoderListTests
 
                    Dim seen As String = Nothing
                    Ui.WhenShown(Of frmEncoder)(Sub(f)
-                                                   seen = f.txtDescription.Text & "|" & f.txtSID.Text
+                                                   seen = f.txtDescription.Text & "|" & f.txtSID.Text & "|" & f.txtLogPath.Text
                                                    Ui.Click(f.cmdCancel)
                                                End Sub)
                    Ui.Click(Rows(main)(0))
                    Ui.Click(main.cmdEdit)
-                   Assert.Equal("Studio One|live", seen)
+                   Assert.Equal("Studio One|live|D:\Logs\", seen)
 
-                   Ui.WhenShown(Of frmEncoder)(Sub(f) Ui.Click(f.cmdSave))
+                   ' ShoutCast 1 takes no SID, so the copy's URL ends at the port.
+                   Ui.WhenShown(Of frmEncoder)(Sub(f)
+                                                   f.cboServerType.SelectedIndex = 0
+                                                   Ui.Click(f.cmdSave)
+                                               End Sub)
                    Ui.Click(main.cmdCopy)
                    Assert.Equal({"Studio One", "Studio One (Copy)"}, Rows(main).Select(Function(r) CStr(r.Description)))
+                   Assert.Equal("127.0.0.1:8000", Rows(main)(1).Encoder.StreamURL)
 
                    Ui.Click(Rows(main)(1))
                    Ui.AnswerMessageBox(DialogResult.Yes)
@@ -47,6 +53,14 @@ Public Class EncoderListTests
                    Dim main As frmMainNew = Ui.StartProgram(clean:=False)
                    Assert.Equal({"Studio One"}, Rows(main).Select(Function(r) CStr(r.Description)))
                    Assert.Equal("127.0.0.1:8000/live", Rows(main)(0).Encoder.StreamURL)
+                   Assert.Equal("D:\Logs\", Rows(main)(0).Encoder.LogPath)
+                   Ui.CloseProgram(main)
+               End Sub)
+        ' A row the list cannot take (here one without a description) still leaves the list shown.
+        File.WriteAllText(Path.Combine(AppHost.AppHelpers.ModuleSetting("Encoders"), "encoders.xml"), "<Data><Encoder><StreamURL>127.0.0.1:8000</StreamURL></Encoder></Data>")
+        Ui.Run(Sub()
+                   Dim main As frmMainNew = Ui.StartProgram(clean:=False)
+                   Assert.True(main.pnlEncoders.Visible, "the encoder list stays hidden")
                    Ui.CloseProgram(main)
                End Sub)
     End Sub

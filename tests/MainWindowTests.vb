@@ -7,6 +7,10 @@ Public Class MainWindowTests
     <Fact>
     Public Sub StartPathOpensMainWindowWithItsToolbarTitleAndFooter()
         Ui.Run(Sub()
+                   ' An old install's settings are migrated at start; a DSP record without the enabled flag is kept.
+                   Directory.CreateDirectory("C:\LorreRio\LiveStream")
+                   AppHost.AppHelpers.SaveSetting("Settings", "Version", "0")
+                   AppHost.AppHelpers.SaveSetting("Settings", "DSPs", "Echo" & ChrW(1) & "/dsp/Studio/echo.dll" & ChrW(0))
                    Dim app As New GaltaVia.My.MyApplication()
                    app.GetType().GetMethod("OnCreateMainForm", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(app, Nothing)
                    Dim main As GaltaVia.frmMainNew = app.GetType().GetProperty("MainForm", BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public).GetValue(app)
@@ -18,6 +22,8 @@ Public Class MainWindowTests
                    Assert.StartsWith("LiveStream v4.12.2023.0901 [Not Licensed]", main.Text)
                    Assert.True(Ui.Wait(Function() main.lblInformation.Text.Contains("You need a license")))
                    Assert.Equal(main.pnlEncoders.Controls.Count.ToString(), main.lblEncoderCount.Text)
+                   Assert.Equal("1" & ChrW(1) & "(Studio) Echo" & ChrW(1) & "/dsp/studio/echo.dll" & ChrW(1) & "Studio" & ChrW(0), AppHost.AppHelpers.ReadSetting("Settings", "DSPs", ""))
+                   Process.Start("rm", "-r """ & Path.GetFullPath("C:\LorreRio\LiveStream") & """").WaitForExit()  ' Mono's path mapping cannot delete it
                    main.MainEncoder.Dispose()
                    main.Dispose()
                End Sub)

@@ -11,6 +11,7 @@ Public Class SettingsAndLogTests
                                                     f.barSilenceThreshold.Value = 30
                                                     f.txtSilenceLength.Value = 9
                                                     f.chkOnSilenceUseEmergency.Checked = True
+                                                    f.txtEmailPassword.Text = "Größe-été"
                                                     Ui.Click(f.cmdSave)
                                                 End Sub)
                    Ui.Click(main.cmdSettings)
@@ -20,11 +21,11 @@ Public Class SettingsAndLogTests
 
                    Dim seen As String = Nothing
                    Ui.WhenShown(Of frmSettings)(Sub(f)
-                                                    seen = f.barSilenceThreshold.Value & "|" & f.txtSilenceLength.Value & "|" & f.chkOnSilenceUseEmergency.Checked
+                                                    seen = f.barSilenceThreshold.Value & "|" & f.txtSilenceLength.Value & "|" & f.chkOnSilenceUseEmergency.Checked & "|" & f.txtEmailPassword.Text
                                                     Ui.Click(f.cmdCancel)
                                                 End Sub)
                    Ui.Click(main.cmdSettings)
-                   Assert.Equal("30|9|True", seen)
+                   Assert.Equal("30|9|True|Größe-été", seen)
                    Ui.CloseProgram(main)
                End Sub)
     End Sub
