@@ -1,82 +1,105 @@
-<Microsoft.VisualBasic.CompilerServices.DesignerGenerated()>
+Imports DevExpress.XtraEditors
+
 Partial Public Class frmEncoder
     Inherits DevExpress.XtraEditors.XtraForm
 
-    'Required by the Windows Form Designer
-    Private _components As System.ComponentModel.IContainer
+    Public Saved As Boolean = False
+    Public Changed As Boolean = True
 
-    Friend WithEvents cboChannels As DevExpress.XtraEditors.ComboBoxEdit
-    Friend WithEvents LabelControl7 As DevExpress.XtraEditors.LabelControl
-    Friend WithEvents LabelControl19 As DevExpress.XtraEditors.LabelControl
-    Friend WithEvents chkPublic As DevExpress.XtraEditors.CheckEdit
-    Friend WithEvents LabelControl6 As DevExpress.XtraEditors.LabelControl
-    Friend WithEvents cboEncodeType As DevExpress.XtraEditors.ComboBoxEdit
-    Friend WithEvents cboFrequency As DevExpress.XtraEditors.ComboBoxEdit
-    Friend WithEvents cboBitrate As DevExpress.XtraEditors.ComboBoxEdit
-    Friend WithEvents txtPassword As DevExpress.XtraEditors.TextEdit
-    Friend WithEvents LabelControl8 As DevExpress.XtraEditors.LabelControl
-    Friend WithEvents LabelControl2 As DevExpress.XtraEditors.LabelControl
-    Friend WithEvents txtStreamURL As DevExpress.XtraEditors.TextEdit
-    Friend WithEvents LabelControl1 As DevExpress.XtraEditors.LabelControl
-    Friend WithEvents txtDescription As DevExpress.XtraEditors.TextEdit
-    Friend WithEvents LabelControl23 As DevExpress.XtraEditors.LabelControl
-    Friend WithEvents txtSID As DevExpress.XtraEditors.TextEdit
-    Friend WithEvents lblMountID As DevExpress.XtraEditors.LabelControl
-    Friend WithEvents spnPort As DevExpress.XtraEditors.SpinEdit
-    Friend WithEvents chkNoMeta As DevExpress.XtraEditors.CheckEdit
-    Friend WithEvents cboServerType As DevExpress.XtraEditors.ComboBoxEdit
-    Friend WithEvents LabelControl21 As DevExpress.XtraEditors.LabelControl
-    Friend WithEvents FormAssistant1 As DevExpress.XtraBars.FormAssistant
-    Friend WithEvents pageStatistics As DevExpress.XtraBars.Navigation.NavigationPage
-    Friend WithEvents txtUsername As DevExpress.XtraEditors.TextEdit
-    Friend WithEvents LabelControl24 As DevExpress.XtraEditors.LabelControl
-    Friend WithEvents LabelControl26 As DevExpress.XtraEditors.LabelControl
-    Friend WithEvents rdoStats As DevExpress.XtraEditors.RadioGroup
-    Friend WithEvents cboStatServerType As DevExpress.XtraEditors.ComboBoxEdit
-    Friend WithEvents LabelControl29 As DevExpress.XtraEditors.LabelControl
-    Friend WithEvents spnStatPort As DevExpress.XtraEditors.SpinEdit
-    Friend WithEvents LabelControl30 As DevExpress.XtraEditors.LabelControl
-    Friend WithEvents txtStatSID As DevExpress.XtraEditors.TextEdit
-    Friend WithEvents LabelControl31 As DevExpress.XtraEditors.LabelControl
-    Friend WithEvents txtStatPassword As DevExpress.XtraEditors.TextEdit
-    Friend WithEvents LabelControl32 As DevExpress.XtraEditors.LabelControl
-    Friend WithEvents txtStatServer As DevExpress.XtraEditors.TextEdit
-    Friend WithEvents LabelControl33 As DevExpress.XtraEditors.LabelControl
-    Friend WithEvents pnlStats As DevExpress.XtraEditors.PanelControl
-    Friend WithEvents pageOther As DevExpress.XtraBars.Navigation.NavigationPage
-    Friend WithEvents chkStartup As DevExpress.XtraEditors.CheckEdit
-    Friend WithEvents chkDelayMetaData As DevExpress.XtraEditors.CheckEdit
-    Friend WithEvents spnDelayMetaData As DevExpress.XtraEditors.SpinEdit
-    Friend WithEvents chkUseDSP As DevExpress.XtraEditors.CheckEdit
-    Friend WithEvents chkIpCheck As DevExpress.XtraEditors.CheckEdit
+    Public Sub New()
+
+        InitializeComponent()
+
+    End Sub
+
+    Public Sub NewEncoder()
+
+        EditMode = _EditMode.[New]
+        MyEncoder = New Encoder
+        Call LoadSettings()
+
+        ' Set after LoadSettings so a new encoder always starts on port 8000 for both stream and
+        ' statistics, whatever LoadSettings left in the spinners.
+        spnPort.Value = 8000
+        spnStatPort.Value = 8000
+
+    End Sub
+
+    Public Sub EditEncoder(ByVal enc As Encoder)
+
+        EditMode = _EditMode.Edit
+        MyEncoder = enc
+        Call LoadSettings()
+
+    End Sub
 
     ''' <summary>
-    ''' These public fields have no initial value: MyEncoder starts as Nothing, and Saved and
-    ''' Changed start as False until other code sets them. Code reading them must allow for that
-    ''' unset state.
+    ''' Builds a new encoder from an existing one by copying every public field of enco onto a fresh
+    ''' Encoder through late binding, so the copy is saved as a new entry and never edits the
+    ''' source.
     ''' </summary>
-    Public MyEncoder As Encoder
+    Public Sub CopyEncoder(ByVal enco As Encoder)
 
-    Public EditMode As _EditMode
+        EditMode = _EditMode.[New]
 
-    'Form overrides dispose to clean up the component list.
-    <System.Diagnostics.DebuggerNonUserCode()>
-    Protected Overrides Sub Dispose(ByVal disposing As Boolean)
-        ' The Finally makes the base XtraForm cleanup run even when disposing one of the contained
-        ' components throws, so a failure there cannot leave the form itself half released.
-        Try
-            ' Contained components are released only on an explicit Dispose call; when disposing
-            ' is False the call comes from finalization, where those objects may already be
-            ' finalized and must not be touched. The Nothing check covers a form that never
-            ' created the container.
-            If disposing AndAlso _components IsNot Nothing Then
-                _components.Dispose()
-            End If
-        Finally
-            ' Passes the same disposing flag through, so the base class takes the same path
-            ' (managed plus unmanaged, or unmanaged only) as the cleanup above.
-            MyBase.Dispose(disposing)
-        End Try
+        MyEncoder = New Encoder
+        ' Only fields are read here, so values held in properties of Encoder are not carried over
+        ' to the copy.
+        Dim members As System.Reflection.FieldInfo() = enco.GetType().GetFields()
+        For Each member As System.Reflection.FieldInfo In members
+            If (member.IsPublic) Then CallByName(MyEncoder, member.Name, CallType.Set, member.GetValue(enco))
+        Next
+
+        Call LoadSettings()
+        ' Runs after LoadSettings so the suffix lands on the description already shown, e.g.
+        ' "Studio A" becomes "Studio A (Copy)".
+        txtDescription.Text += " (Copy)"
+
     End Sub
+
+    ''' <summary>
+    ''' Lists capture devices through the main window's shared encoder, re-initialised with the
+    ''' chosen device type and capture mode.
+    ''' </summary>
+    Private Sub PopulateDevices()
+
+        Dim DeviceList As Encoder = frmMainNew.MainEncoder
+        ' The second argument is True only when the first capture option is selected.
+        DeviceList.Init(cboDeviceType.SelectedIndex, cboCapture.SelectedIndex = 0)
+
+        cboDevices.Properties.Items.Clear()
+        For Each Device In DeviceList.Devices
+            cboDevices.Properties.Items.Add(New DeviceItem(Device.Value, Device.Key))
+        Next
+
+        ' Separate left and right channel pickers apply only to ASIO devices.
+        cboLeft.Visible = DeviceList.DeviceType = Encoder._DeviceType.ASIO
+        lblLeft.Visible = cboLeft.Visible
+        cboRight.Visible = DeviceList.DeviceType = Encoder._DeviceType.ASIO
+        lblRight.Visible = cboRight.Visible
+
+    End Sub
+
+    ''' <summary>
+    ''' Fills the device lists first, because the saved channel indexes are checked against the item
+    ''' counts of those lists.
+    ''' </summary>
+    Private Sub RestoreChannelSelections()
+
+        Call PopulateDevices()
+
+        ' A saved index is applied only if it is below the item count. For example, a saved "3"
+        ' with two channels leaves the selection unchanged, and non-numeric text reads as 0.
+        If Val(AppHost.AppHelpers.ReadSetting("Settings", "ASIOChannel1", "0")) < cboLeft.Properties.Items.Count Then
+            cboLeft.SelectedIndex = CInt(Val(AppHost.AppHelpers.ReadSetting("Settings", "ASIOChannel1", "")))
+        End If
+        If Val(AppHost.AppHelpers.ReadSetting("Settings", "ASIOChannel2", "0")) < cboRight.Properties.Items.Count Then
+            cboRight.SelectedIndex = CInt(Val(AppHost.AppHelpers.ReadSetting("Settings", "ASIOChannel2", "")))
+        End If
+        If cboDevices.Properties.Items.Count > 0 Then cboDevices.SelectedIndex = 0
+
+
+    End Sub
+
 
 End Class
