@@ -19,7 +19,7 @@ Partial Public Class frmMainNew
     ''' Handle of the emergency file stream. 0 means nothing is loaded, and PlayEmergencyFile and
     ''' StopPlayback both test for that.
     ''' </summary>
-    Private _peakLeft As Integer
+    Private _emergencyStream As Integer
     Private _emergencySyncHandle As Integer
     Private _fadingOutEmergencyFile As Boolean
     Private _endSyncCallback As SYNCPROC
@@ -48,41 +48,38 @@ Partial Public Class frmMainNew
         End If
         Dim fileName As String = AppHelpers.ReadSetting("Settings", "EmergencyFile", "")
         fileName = AppHelpers.ApplyDateToFileName(fileName, AppHelpers.ReadSetting("Settings", "EmergencyFileDateAdd", "0"), AppHelpers.ReadSetting("Settings", "EmergencyFileDateAddInterval", "0"))
-        Dim EmergencyFile As String = fileName
-        Dim paramFixedFileName As Integer = 0
-        fileName = AppHelpers.ApplyDateToFileName(EmergencyFile, AppHelpers.ReadSetting("Settings", "EmergencyFileDateAdd", "0"), AppHelpers.ReadSetting("Settings", "EmergencyFileDateAddInterval", "0"))
         If IO.File.Exists(fileName) Then
             ' -1 selects the system default device in BASS.
             Dim paramPlayDevice As Integer = AppHelpers.ReadSetting("Settings", "PlayDevice", -1)
             Select Case AppHelpers.ReadSetting("Settings", "PlayDeviceType", 0)
-                Case 0  'BASS
+                Case Encoder._DeviceType.DirectSound
                     Bass.BASS_Init(paramPlayDevice, 48000, BASSInit.BASS_DEVICE_DSOUND, Me.Handle)
                     ' If BASS_Init fails because the device is already open, BASS_SetDevice still
                     ' selects it. The stream below is created on the current device, so this must
                     ' run first.
                     Bass.BASS_SetDevice(paramPlayDevice)
-                    _peakLeft = Bass.BASS_StreamCreateFile(fileName, 0, 0, BASSFlag.BASS_SAMPLE_SOFTWARE)
-                    If _peakLeft = 0 Then
+                    _emergencyStream = Bass.BASS_StreamCreateFile(fileName, 0, 0, BASSFlag.BASS_SAMPLE_SOFTWARE)
+                    If _emergencyStream = 0 Then
                         StopPlayback()
                     End If
-                Case 1
+                Case Encoder._DeviceType.WASAPI
                     ' WASAPI and ASIO pull data from the stream themselves, so it is created as a
                     ' decode channel and is never played by BASS output.
-                    _peakLeft = Bass.BASS_StreamCreateFile(fileName, 0, 0, BASSFlag.BASS_STREAM_DECODE Or BASSFlag.BASS_SAMPLE_SOFTWARE)
+                    _emergencyStream = Bass.BASS_StreamCreateFile(fileName, 0, 0, BASSFlag.BASS_STREAM_DECODE Or BASSFlag.BASS_SAMPLE_SOFTWARE)
                     _wasapiHandler = New BassWasapiHandler(paramPlayDevice, False, 48000, 2, 0, 0)
                     _wasapiHandler.Init(False)
                     _wasapiHandler.Start()
                     ' The device is opened and started, then paused, so PlayEmergencyFile only has
                     ' to unpause it.
                     _wasapiHandler.Pause(True)
-                    If _peakLeft <> 0 Then
-                        _wasapiHandler.AddOutputSource(_peakLeft, BASSFlag.BASS_DEFAULT)
+                    If _emergencyStream <> 0 Then
+                        _wasapiHandler.AddOutputSource(_emergencyStream, BASSFlag.BASS_DEFAULT)
                     Else
                         StopPlayback()
                     End If
-                Case 2
-                    _peakLeft = Bass.BASS_StreamCreateFile(fileName, 0, 0, BASSFlag.BASS_STREAM_DECODE Or BASSFlag.BASS_SAMPLE_SOFTWARE)
-                    If _peakLeft <> 0 Then
+                Case Encoder._DeviceType.ASIO
+                    _emergencyStream = Bass.BASS_StreamCreateFile(fileName, 0, 0, BASSFlag.BASS_STREAM_DECODE Or BASSFlag.BASS_SAMPLE_SOFTWARE)
+                    If _emergencyStream <> 0 Then
                         _asioChannel1 = AppHelpers.ReadSetting("Settings", "PlayASIOChannel1", 0)
                         _asioChannel2 = AppHelpers.ReadSetting("Settings", "PlayASIOChannel2", 0)
                         If Not BassAsio.BASS_ASIO_Init(paramPlayDevice, BASSASIOInit.BASS_ASIO_THREAD) Then BassAsio.BASS_ASIO_SetDevice(paramPlayDevice)
@@ -90,7 +87,7 @@ Partial Public Class frmMainNew
                         ' Channel 2 is joined to channel 1 so both play together from the one
                         ' assigned stream.
                         BassAsio.BASS_ASIO_ChannelJoin(False, _asioChannel2, _asioChannel1)
-                        _asioHandler.AssignOutputChannel(_peakLeft)
+                        _asioHandler.AssignOutputChannel(_emergencyStream)
                         _asioHandler.Start(0, 0)
                         _asioHandler.Pause(True)
                     Else
@@ -109,24 +106,24 @@ Partial Public Class frmMainNew
         End If
         If AppHelpers.ReadSetting("Settings", "PlayToDevice", 0) Then
             ' The stream is created on first use. If the file does not exist, the handle stays 0.
-            If _peakLeft = 0 Then StartEmergencyFile()
+            If _emergencyStream = 0 Then StartEmergencyFile()
             Select Case AppHelpers.ReadSetting("Settings", "PlayDeviceType", 0)
-                Case 0
-                    Bass.BASS_ChannelPlay(_peakLeft, False)
-                Case 1
+                Case Encoder._DeviceType.DirectSound
+                    Bass.BASS_ChannelPlay(_emergencyStream, False)
+                Case Encoder._DeviceType.WASAPI
                     If _wasapiHandler IsNot Nothing Then
                         _wasapiHandler.Pause(False)
-                        Bass.BASS_ChannelPlay(_peakLeft, False)
+                        Bass.BASS_ChannelPlay(_emergencyStream, False)
                     End If
-                Case 2
+                Case Encoder._DeviceType.ASIO
                     If _asioHandler IsNot Nothing Then
                         _asioHandler.Pause(False)
-                        Bass.BASS_ChannelPlay(_peakLeft, False)
+                        Bass.BASS_ChannelPlay(_emergencyStream, False)
                     End If
             End Select
             ' The loop flag is set so the file repeats until FadeEmergencyFile or StopPlayback
             ' ends it.
-            Bass.BASS_ChannelFlags(_peakLeft, BASSFlag.BASS_DEFAULT Or BASSFlag.BASS_SAMPLE_LOOP, BASSFlag.BASS_DEFAULT Or BASSFlag.BASS_SAMPLE_LOOP)
+            Bass.BASS_ChannelFlags(_emergencyStream, BASSFlag.BASS_DEFAULT Or BASSFlag.BASS_SAMPLE_LOOP, BASSFlag.BASS_DEFAULT Or BASSFlag.BASS_SAMPLE_LOOP)
         End If
     End Sub
 
@@ -134,13 +131,13 @@ Partial Public Class frmMainNew
         If Not AppHelpers.IsDebugMode() Then
             On Error Resume Next
         End If
-        If _peakLeft <> 0 Then
+        If _emergencyStream <> 0 Then
             _fadingOutEmergencyFile = True
             ' This one-time sync fires when the volume slide below finishes. The callback is kept
             ' in a field so the delegate stays alive while BASS holds it.
-            _emergencySyncHandle = Bass.BASS_ChannelSetSync(_peakLeft, BASSSync.BASS_SYNC_SLIDE Or BASSSync.BASS_SYNC_ONETIME, 0, _endSyncCallback, IntPtr.Zero)
+            _emergencySyncHandle = Bass.BASS_ChannelSetSync(_emergencyStream, BASSSync.BASS_SYNC_SLIDE Or BASSSync.BASS_SYNC_ONETIME, 0, _endSyncCallback, IntPtr.Zero)
             ' Volume goes to 0 over 2000 ms. The stream is not stopped or freed here.
-            Bass.BASS_ChannelSlideAttribute(_peakLeft, BASSAttribute.BASS_ATTRIB_VOL, 0, 2000)
+            Bass.BASS_ChannelSlideAttribute(_emergencyStream, BASSAttribute.BASS_ATTRIB_VOL, 0, 2000)
         Else
             StopPlayback()
         End If
@@ -150,14 +147,14 @@ Partial Public Class frmMainNew
         If Not AppHelpers.IsDebugMode() Then
             On Error Resume Next
         End If
-        If _peakLeft <> 0 Then
+        If _emergencyStream <> 0 Then
             ' The sync is removed before the stream is freed so the slide callback cannot fire on
             ' a freed handle.
-            Bass.BASS_ChannelRemoveSync(_peakLeft, _emergencySyncHandle)
-            Bass.BASS_ChannelStop(_peakLeft)
-            Bass.BASS_StreamFree(_peakLeft)
+            Bass.BASS_ChannelRemoveSync(_emergencyStream, _emergencySyncHandle)
+            Bass.BASS_ChannelStop(_emergencyStream)
+            Bass.BASS_StreamFree(_emergencyStream)
             ' Reset so the next PlayEmergencyFile recreates the stream.
-            _peakLeft = 0
+            _emergencyStream = 0
         End If
         If _wasapiHandler IsNot Nothing Then
             _wasapiHandler.Stop()
@@ -171,12 +168,12 @@ Partial Public Class frmMainNew
         End If
     End Sub
 
-    Private Function FindDeviceIndex(name As String, inputDevice As Boolean, pParamDeviceType As Integer) As Integer
+    Private Function FindDeviceIndex(name As String, inputDevice As Boolean, deviceType As Integer) As Integer
         ' If no name matches, index 1 is returned rather than an error value, whatever the device
         ' type.
         Dim pDevIndex As Integer = 1
-        Select Case pParamDeviceType
-            Case 0  'BASS
+        Select Case deviceType
+            Case Encoder._DeviceType.DirectSound
                 If inputDevice Then
                     For i = 0 To Bass.BASS_RecordGetDeviceCount() - 1
                         Dim devName As String = Bass.BASS_RecordGetDeviceInfo(i).name
@@ -197,7 +194,7 @@ Partial Public Class frmMainNew
                         End If
                     Next
                 End If
-            Case 1 'WASAPI
+            Case Encoder._DeviceType.WASAPI
                 Dim dev As BASS_WASAPI_DEVICEINFO
                 For i = 0 To BassWasapi.BASS_WASAPI_GetDeviceCount - 1
                     dev = BassWasapi.BASS_WASAPI_GetDeviceInfo(i)
@@ -218,7 +215,7 @@ Partial Public Class frmMainNew
                         End If
                     End If
                 Next
-            Case 2
+            Case Encoder._DeviceType.ASIO
                 Dim devIndex As Integer = 0
                 Dim devInfo As BASS_ASIO_DEVICEINFO = New BASS_ASIO_DEVICEINFO()
                 ' The placeholder object only lets the loop start. It ends when

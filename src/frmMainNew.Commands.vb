@@ -210,7 +210,7 @@ PROC_ERR:
 
     Private Sub StartLogSplitTimer()
 
-        _deviceIndex = CInt(AppHelpers.ReadSetting("Settings", "LoggingSplit", 60))
+        _logSplitMinutes = CInt(AppHelpers.ReadSetting("Settings", "LoggingSplit", 60))
         _forceTimerTick = True
 
         ' A short interval makes the first tick come almost at once after starting.
@@ -286,9 +286,9 @@ PROC_ERR:
                     Bass.BASS_Init(i, 44100, BASSInit.BASS_DEVICE_DEFAULT, Me.Handle)
                     Bass.BASS_SetDevice(i)
                     ' A split stream of the mixer channel plays a copy of the mixer output on the
-                    ' monitor device; its handle is kept in _checkCount.
-                    _checkCount = BassMix.BASS_Split_StreamCreate(AppHelpers.MixerChannel, BASSFlag.BASS_DEFAULT, Nothing)
-                    Bass.BASS_ChannelPlay(_checkCount, False)
+                    ' monitor device; its handle is kept in _outputMonitorStream.
+                    _outputMonitorStream = BassMix.BASS_Split_StreamCreate(AppHelpers.MixerChannel, BASSFlag.BASS_DEFAULT, Nothing)
+                    Bass.BASS_ChannelPlay(_outputMonitorStream, False)
                     Exit For
                 End If
             End If
@@ -298,10 +298,10 @@ PROC_ERR:
 
     Private Sub StopOutputMonitor()
 
-        If _checkCount <> 0 Then
-            Bass.BASS_ChannelStop(_checkCount)
-            Bass.BASS_StreamFree(_checkCount)
-            _checkCount = 0
+        If _outputMonitorStream <> 0 Then
+            Bass.BASS_ChannelStop(_outputMonitorStream)
+            Bass.BASS_StreamFree(_outputMonitorStream)
+            _outputMonitorStream = 0
         End If
 
     End Sub

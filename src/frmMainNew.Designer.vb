@@ -468,15 +468,15 @@ Partial Class frmMainNew
     Private _logIndex As Integer
     Friend WithEvents tmrLog As Timer
     Private _lastTimerMinute As Integer
-    Private _lastPollTime As Date
+    Private _logStartTime As Date
     Private _mainStreamHandle As Integer
     Private _mixerChannelHandle As Integer
     Private _peakCount As Integer
     Private _forceTimerTick As Boolean
-    Private _deviceIndex As Integer
+    Private _logSplitMinutes As Integer
     Private _lastCheckTime As Date
     Friend WithEvents tmrCheck As Timer
-    Private _checkCount As Integer
+    Private _outputMonitorStream As Integer
     Private InitDevice As Boolean
 
 End Class

@@ -15,7 +15,7 @@ Partial Public Class frmMainNew
 
 #Region "Routines to do with Encoders"
 
-    Private Sub SelectEncoderRow(e As Object, f As EventArgs)
+    Private Sub SelectEncoderRow(sender As Object, e As EventArgs)
         If Not AppHelpers.IsDebugMode() Then
             ' Errors go to the label only outside debugging, so in the debugger exceptions break
             ' where they occur.
@@ -30,21 +30,21 @@ Partial Public Class frmMainNew
             c.BackColor = ColorTranslator.FromHtml(IIf(rowIndex Mod 2 <> 0, "#222222", "#272727"))
             rowIndex += 1
         Next
-        _selectedEncoder = CType(e, ctlEncoder)
+        _selectedEncoder = CType(sender, ctlEncoder)
         _selectedEncoder.Selected = True
 L0:
         AppHelpers.LogError(System.Reflection.MethodBase.GetCurrentMethod().DeclaringType.Name & " (" & System.Reflection.MethodBase.GetCurrentMethod().Name & ")", False, "", False)
     End Sub
 
-    Private Sub OnEncoderDoubleClick(e As Object, f As EventArgs)
+    Private Sub OnEncoderDoubleClick(sender As Object, e As EventArgs)
         EditSelectedEncoder()
     End Sub
 
-    Private Sub OnEncoderStateChanged(e As Object, f As EventArgs)
+    Private Sub OnEncoderStateChanged(sender As Object, e As EventArgs)
         ' With no encoder on air, a playing emergency file is faded out.
-        Dim g_OnAir As Integer = CheckActiveEncoders()
-        MainEncoder.EncodersRunning = g_OnAir
-        If g_OnAir = 0 AndAlso MainEncoder.OnSilenceEmergencyFile Then
+        Dim encodersOnAir As Integer = CheckActiveEncoders()
+        MainEncoder.EncodersRunning = encodersOnAir
+        If encodersOnAir = 0 AndAlso MainEncoder.OnSilenceEmergencyFile Then
             MainEncoder.FadeEmergencyFile()
         End If
     End Sub
@@ -90,30 +90,30 @@ L0:
                 .CopyEncoder(_selectedEncoder.Encoder)
                 .ShowDialog(Me)
                 If .Saved Then
-                    Dim g_NewStat As New ctlEncoder
-                    g_NewStat.Encoder = .MyEncoder
+                    Dim newRow As New ctlEncoder
+                    newRow.Encoder = .MyEncoder
                     ' The slot equals the current row count, so the copy is placed after the last
                     ' row.
-                    Dim g_NextSlot As Integer = pnlEncoders.Controls.Count
-                    g_NewStat.Left = 0
-                    g_NewStat.Width = pnlEncoders.Width
-                    g_NewStat.Height = 75
+                    Dim slot As Integer = pnlEncoders.Controls.Count
+                    newRow.Left = 0
+                    newRow.Width = pnlEncoders.Width
+                    newRow.Height = 75
                     ' Each row takes 76 px, which is its 75 px height plus a 1 px gap.
                     ' AutoScrollPosition.Y is zero or negative once the panel is scrolled, so
                     ' adding it turns the slot position into a client coordinate.
-                    g_NewStat.Top = (g_NextSlot * 76) + pnlEncoders.AutoScrollPosition.Y
-                    g_NewStat.Description = .MyEncoder.Description
-                    g_NewStat.Stats = ""
-                    g_NewStat.BackColor = ColorTranslator.FromHtml(IIf(g_NextSlot Mod 2 <> 0, "#222222", "#272727"))
+                    newRow.Top = (slot * 76) + pnlEncoders.AutoScrollPosition.Y
+                    newRow.Description = .MyEncoder.Description
+                    newRow.Stats = ""
+                    newRow.BackColor = ColorTranslator.FromHtml(IIf(slot Mod 2 <> 0, "#222222", "#272727"))
 
-                    AddHandler g_NewStat.ClickRow, AddressOf SelectEncoderRow
-                    AddHandler g_NewStat.DoubleClickRow, AddressOf OnEncoderDoubleClick
-                    AddHandler g_NewStat.Encoder_On, AddressOf OnEncoderStateChanged
-                    AddHandler g_NewStat.Encoder_Off, AddressOf OnEncoderStateChanged
-                    pnlEncoders.Controls.Add(g_NewStat)
-                    g_NewStat.Anchor = AnchorStyles.Top Or AnchorStyles.Left Or AnchorStyles.Right
-                    pnlEncoders.ScrollControlIntoView(g_NewStat)
-                    SelectEncoderRow(g_NewStat, Nothing)
+                    AddHandler newRow.ClickRow, AddressOf SelectEncoderRow
+                    AddHandler newRow.DoubleClickRow, AddressOf OnEncoderDoubleClick
+                    AddHandler newRow.Encoder_On, AddressOf OnEncoderStateChanged
+                    AddHandler newRow.Encoder_Off, AddressOf OnEncoderStateChanged
+                    pnlEncoders.Controls.Add(newRow)
+                    newRow.Anchor = AnchorStyles.Top Or AnchorStyles.Left Or AnchorStyles.Right
+                    pnlEncoders.ScrollControlIntoView(newRow)
+                    SelectEncoderRow(newRow, Nothing)
                 End If
                 ' This runs whether or not the copy dialog was saved.
                 SaveEncoders()
@@ -133,47 +133,47 @@ L0:
         If File.Exists(AppHelpers.ModuleSetting("Encoders") & "\" &
                        If(AppHelpers.ProfileNumber > 1, AppHelpers.ProfileNumber & "_", "") &
                        "encoders.xml") Then
-            Dim g_EncoderSet As New DataSet
-            g_EncoderSet.ReadXml(AppHelpers.ModuleSetting("Encoders") & "\" &
+            Dim encoderSet As New DataSet
+            encoderSet.ReadXml(AppHelpers.ModuleSetting("Encoders") & "\" &
                                  If(AppHelpers.ProfileNumber > 1, AppHelpers.ProfileNumber & "_", "") &
                                  "encoders.xml")
 
             ' The panel is hidden while rows are added so it does not repaint after each one.
             pnlEncoders.Hide()
-            Dim g_Slot As Integer = 0
-            If g_EncoderSet.Tables.Count > 0 Then
-                Using encoderView As New DataView(g_EncoderSet.Tables(0))
+            Dim slot As Integer = 0
+            If encoderSet.Tables.Count > 0 Then
+                Using encoderView As New DataView(encoderSet.Tables(0))
                     ' Rows are placed in alphabetical Description order, not file order, so slot
                     ' numbers follow the sort.
                     encoderView.Sort = "Description ASC"
 
                     For Each rowView As DataRowView In encoderView
-                        Dim GRow As DataRow = rowView.Row
-                        Dim g_NewStat As New ctlEncoder
-                        g_NewStat.Left = 0
-                        g_NewStat.Width = pnlEncoders.Width
-                        g_NewStat.Height = 75
-                        g_NewStat.Top = (g_Slot * 76)
+                        Dim dataRow As DataRow = rowView.Row
+                        Dim newRow As New ctlEncoder
+                        newRow.Left = 0
+                        newRow.Width = pnlEncoders.Width
+                        newRow.Height = 75
+                        newRow.Top = (slot * 76)
 
-                        For Each GCol As DataColumn In GRow.Table.Columns
-                            SetEncoderSetting(GCol.ColumnName, GRow.Item(GCol), g_NewStat.Encoder)
+                        For Each column As DataColumn In dataRow.Table.Columns
+                            SetEncoderSetting(column.ColumnName, dataRow.Item(column), newRow.Encoder)
                         Next
-                        g_NewStat.Description = GRow.Item("Description")
-                        g_NewStat.Stats = ""
-                        g_NewStat.BackColor = ColorTranslator.FromHtml(IIf(g_Slot Mod 2 <> 0, "#222222", "#272727"))
-                        g_NewStat.Encoder.WinHandle = Me.Handle
+                        newRow.Description = dataRow.Item("Description")
+                        newRow.Stats = ""
+                        newRow.BackColor = ColorTranslator.FromHtml(IIf(slot Mod 2 <> 0, "#222222", "#272727"))
+                        newRow.Encoder.WinHandle = Me.Handle
 
-                        AddHandler g_NewStat.ClickRow, AddressOf SelectEncoderRow
-                        AddHandler g_NewStat.DoubleClickRow, AddressOf OnEncoderDoubleClick
-                        AddHandler g_NewStat.Encoder_On, AddressOf OnEncoderStateChanged
-                        AddHandler g_NewStat.Encoder_Off, AddressOf OnEncoderStateChanged
+                        AddHandler newRow.ClickRow, AddressOf SelectEncoderRow
+                        AddHandler newRow.DoubleClickRow, AddressOf OnEncoderDoubleClick
+                        AddHandler newRow.Encoder_On, AddressOf OnEncoderStateChanged
+                        AddHandler newRow.Encoder_Off, AddressOf OnEncoderStateChanged
 
-                        pnlEncoders.Controls.Add(g_NewStat)
-                        g_Slot = g_Slot + 1
+                        pnlEncoders.Controls.Add(newRow)
+                        slot = slot + 1
                     Next
                 End Using
-                For Each g_Encoder As ctlEncoder In pnlEncoders.Controls
-                    g_Encoder.Anchor = AnchorStyles.Top Or AnchorStyles.Left Or AnchorStyles.Right
+                For Each encoderRow As ctlEncoder In pnlEncoders.Controls
+                    encoderRow.Anchor = AnchorStyles.Top Or AnchorStyles.Left Or AnchorStyles.Right
                 Next
 
             End If
@@ -224,7 +224,7 @@ L0:
         ' The delegate is kept in a field so it stays alive as long as the form, because BASS
         ' holds only a native pointer to it and a collected delegate would fail when it is called
         ' back.
-        _endSyncCallback = New SYNCPROC(AddressOf StreamLevel)
+        _endSyncCallback = New SYNCPROC(AddressOf OnEmergencyFadeEnded)
 
         tmrMultistationHealth.Interval = 500
         WindowsMessaging.Initialize("GmFNsHIpGWsIVhGOhCRrJRhGLwGMtJ")
@@ -263,7 +263,7 @@ L0:
         tmrCastServiceHealth.Enabled = True
 
         AppHelpers.WriteLog("Version: " & AppHelpers.GetVersion(), True, False)
-' The label is also reached when no error occurs, so this logging runs on every call. The tray
+' The label is also reached when no error occurs; LogError writes only when one is set. The tray
 ' check below it runs even if startup stopped partway.
 L0:
         AppHelpers.LogError(System.Reflection.MethodBase.GetCurrentMethod().DeclaringType.Name & " (" & System.Reflection.MethodBase.GetCurrentMethod().Name & ")", False, "", False)

@@ -10,8 +10,6 @@ Partial Public Class frmMainNew
         'setup Main form title
         On Error GoTo Handler
 
-        Dim CheckAlternateVersionAreaDetails As Integer = CheckActiveEncoders()
-
         Dim tmpText As String = ""
 
         tmpText = "LiveStream" & " " & "v" & GetVersion() & " " & "[" & If(IsDebugMode(), "Licensed - IDE", If(IsLmMode(), g_ProLicense.ExpiryDateText, g_License.LicenseText)) & "]" & If(ProfileName.ToUpper.Length > 0, " [" & ProfileName.ToUpper & "]", "") & If(UseProfile, " [MS:" & ProfileNumber & "]", "")
@@ -84,8 +82,8 @@ Handler:
 
                     WriteLog("Incoming Command: " & varBuffer, True, True)
 
-                    Dim ItemSgl As String = ""
-                    Dim Item As String = ""
+                    Dim artist As String = ""
+                    Dim title As String = ""
 
                     'ARTIST={0}&TITLE={1}
                     Dim arrBatchCommands() As String = varBuffer.Split("&"c)
@@ -95,11 +93,11 @@ Handler:
                         If arrBatchCommand.Count > 1 Then
                             Select Case arrBatchCommand(0).ToUpper.Trim
                                 Case "ARTIST"
-                                    ItemSgl = arrBatchCommand(1).Trim
-                                    ItemSgl = Uri.UnescapeDataString(ItemSgl)
+                                    artist = arrBatchCommand(1).Trim
+                                    artist = Uri.UnescapeDataString(artist)
                                 Case "TITLE"
-                                    Item = arrBatchCommand(1).Trim
-                                    Item = Uri.UnescapeDataString(Item)
+                                    title = arrBatchCommand(1).Trim
+                                    title = Uri.UnescapeDataString(title)
                             End Select
                         End If
 
@@ -110,9 +108,9 @@ Handler:
                     If SplitChar = "" Then SplitChar = "-"
                     SplitChar = " " & SplitChar & " "
                     If Val(ReadSetting("Settings", "MetaCapturePriority", 0)) = 0 Then
-                        metaText = ItemSgl & If(Item <> "", IIf(ItemSgl <> "", SplitChar, "") & Item, "")
+                        metaText = artist & If(title <> "", IIf(artist <> "", SplitChar, "") & title, "")
                     Else
-                        metaText = Item & If(ItemSgl <> "", IIf(Item <> "", SplitChar, "") & ItemSgl, "")
+                        metaText = title & If(artist <> "", IIf(title <> "", SplitChar, "") & artist, "")
                     End If
 
                     Me.BeginInvoke(Sub()
@@ -123,23 +121,23 @@ Handler:
                     _currentMetadata = metaText
 
                     'send ok to server
-                    Dim is_InternetServerResponseData As String = "Ok" & vbCrLf
-                    SockMeta.Write(e.Handle, is_InternetServerResponseData, is_InternetServerResponseData.Length)
+                    Dim response As String = "Ok" & vbCrLf
+                    SockMeta.Write(e.Handle, response, response.Length)
 
                 End If
             End If
 
         Catch ex As Exception
-            Dim is_InternetServerResponseData As String = "Fail (" & Err.Description & ")" & vbCrLf
-            SockMeta.WriteLine(e.Handle, is_InternetServerResponseData, is_InternetServerResponseData.Length)
+            Dim response As String = "Fail (" & Err.Description & ")" & vbCrLf
+            SockMeta.WriteLine(e.Handle, response, response.Length)
         End Try
 
     End Sub
 
-    Private Sub UpdateLevels(ByRef M As Integer, ByRef S As Integer) Handles MainEncoder.RecordLevel
+    Private Sub UpdateLevels(ByRef leftLevel As Integer, ByRef rightLevel As Integer) Handles MainEncoder.RecordLevel
         On Error GoTo Handler
-        _leftLevel = M
-        _rightLevel = S
+        _leftLevel = leftLevel
+        _rightLevel = rightLevel
 Handler:
         LogError(MethodBase.GetCurrentMethod.DeclaringType.Name & " (" & MethodBase.GetCurrentMethod.Name & ")", , , False)
     End Sub
@@ -251,8 +249,7 @@ Handler:
 
     End Sub
 
-    Private Sub tmrSplash_Tick(sender As Object, e As EventArgs) Handles tmrStart.Tick
-        'splash screen
+    Private Sub tmrStart_Tick(sender As Object, e As EventArgs) Handles tmrStart.Tick
         tmrStart.Enabled = False
         MetaCapture()
         WebServerObject = New HTTPServer
@@ -260,7 +257,7 @@ Handler:
         UpdateOutputMonitor()
     End Sub
 
-    Private Sub SetWarningMeterColors() Handles MainEncoder.EmergencyFileStarted
+    Private Sub OnEmergencyFileStarted() Handles MainEncoder.EmergencyFileStarted
         PlayEmergencyFile()
         Me.BeginInvoke(Sub()
                            barLeft.ColorLower = Color.LightPink
@@ -274,7 +271,7 @@ Handler:
                        End Sub)
     End Sub
 
-    Private Sub SetNormalMeterColors() Handles MainEncoder.EmergencyFileStopped
+    Private Sub OnEmergencyFileStopped() Handles MainEncoder.EmergencyFileStopped
         FadeEmergencyFile()
         Me.BeginInvoke(Sub()
                            barLeft.ColorLower = Color.Green
@@ -413,7 +410,7 @@ Handler:
 
     Private Sub OnMinuteTimerTick(sender As Object, e As EventArgs) Handles tmrLog.Tick
         Dim minutesToday As Integer = DateDiff(DateInterval.Minute, CDate(Now.Date & " 00:00:00"), Now)
-        If MixerChannel <> 0 And MixerChannelNoDsp <> 0 And (_deviceIndex > 0 AndAlso minutesToday Mod _deviceIndex = 0 And _lastTimerMinute <> minutesToday) Or _forceTimerTick Then
+        If MixerChannel <> 0 And MixerChannelNoDsp <> 0 And (_logSplitMinutes > 0 AndAlso minutesToday Mod _logSplitMinutes = 0 And _lastTimerMinute <> minutesToday) Or _forceTimerTick Then
             _lastTimerMinute = minutesToday
             _forceTimerTick = False
             StartLogging(_mixerChannelHandle <> 0)
@@ -442,31 +439,31 @@ Handler:
 
     End Sub
 
-    Private Sub OnPrimaryActionClicked(sender As Object, e As EventArgs) Handles cmdCopy.Click
+    Private Sub cmdCopy_Click(sender As Object, e As EventArgs) Handles cmdCopy.Click
         CopySelectedEncoder()
     End Sub
 
-    Private Sub OnSecondActionClicked(sender As Object, e As EventArgs) Handles cmdAdd.Click
+    Private Sub cmdAdd_Click(sender As Object, e As EventArgs) Handles cmdAdd.Click
         AddEncoder()
     End Sub
 
-    Private Sub OnThirdActionClicked(sender As Object, e As EventArgs) Handles cmdDelete.Click
+    Private Sub cmdDelete_Click(sender As Object, e As EventArgs) Handles cmdDelete.Click
         DeleteEncoder()
     End Sub
 
-    Private Sub OnFourthActionClicked(sender As Object, e As EventArgs) Handles cmdEdit.Click
+    Private Sub cmdEdit_Click(sender As Object, e As EventArgs) Handles cmdEdit.Click
         EditSelectedEncoder()
     End Sub
 
-    Private Sub OnStreamStopped(sender As Object, e As EventArgs) Handles cmdStartAll.Click
+    Private Sub cmdStartAll_Click(sender As Object, e As EventArgs) Handles cmdStartAll.Click
         SetEncodersActive(False)
     End Sub
 
-    Private Sub OnFifthActionClicked(sender As Object, e As EventArgs) Handles cmdStopAll.Click
+    Private Sub cmdStopAll_Click(sender As Object, e As EventArgs) Handles cmdStopAll.Click
         StopAllEncoders()
     End Sub
 
-    Private Sub ToggleLogWindow(sender As Object, e As EventArgs) Handles cmdLog.Click
+    Private Sub cmdLog_Click(sender As Object, e As EventArgs) Handles cmdLog.Click
         If My.Forms.frmLog.Visible = True Then
             My.Forms.frmLog.Focus()
         Else
@@ -474,7 +471,7 @@ Handler:
         End If
     End Sub
 
-    Private Sub OnSixthActionClicked(sender As Object, e As EventArgs) Handles cmdSettings.Click
+    Private Sub cmdSettings_Click(sender As Object, e As EventArgs) Handles cmdSettings.Click
         ApplySettings()
     End Sub
 

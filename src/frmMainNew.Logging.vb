@@ -89,11 +89,11 @@ Partial Public Class frmMainNew
         ' and mixer already exist, so the Else branch frees them.
         If LogSchedule(dayVal, Now().Hour) = True AndAlso System.IO.Directory.Exists(IO.Path.GetDirectoryName(logFilename)) Then
 
-            _lastPollTime = Now
+            _logStartTime = Now
 
             ' File type codes are not in menu order: 0 MP3, 1 M4A, 2 Ogg, 3 Opus, 4 WAV.
             Select Case AppHelpers.ReadSetting("Settings", "LogToFileType", 0)
-                Case 0
+                Case Encoder._LogAs.MP3
 
                     Dim srate As String = ""
                     Select Case logFrequency
@@ -110,19 +110,19 @@ Partial Public Class frmMainNew
                     ' raw.
                     _encoderHandle = BassEnc.BASS_Encode_Start(_mixerChannelHandle, "lame.exe -r -s " & srate & " -b " & logBitrate & " -a -m " & IIf(logChans = 1, "m", "s") & " - """ & logFilename & """", BASSEncode.BASS_ENCODE_NOHEAD Or BASSEncode.BASS_ENCODE_FP_16BIT, Nothing, IntPtr.Zero)
 
-                Case 4
+                Case Encoder._LogAs.WAV
 
                     logFilename = AppHelpers.PrepareFilename(logFilename & ".wav")
 
                     _encoderHandle = BassEnc.BASS_Encode_Start(_mixerChannelHandle, logFilename, BASSEncode.BASS_ENCODE_PCM, Nothing, IntPtr.Zero)
 
-                Case 1
+                Case Encoder._LogAs.AAC
 
                     logFilename = AppHelpers.PrepareFilename(logFilename & ".m4a")
 
                     _encoderHandle = BassEnc.BASS_Encode_Start(_mixerChannelHandle, "ffmpeg-lite.exe -loglevel -8 -f s16le -ac 2 -ar " & logFrequency & " -i - -f adts -b:a " & logBitrate & "k  -c:a libfdk_aac -profile:a aac_he """ & logFilename & """", BASSEncode.BASS_ENCODE_NOHEAD Or BASSEncode.BASS_ENCODE_FP_16BIT, Nothing, IntPtr.Zero)
 
-                Case 2
+                Case Encoder._LogAs.OGG
 
                     logFilename = AppHelpers.PrepareFilename(logFilename & ".ogg")
 
@@ -130,7 +130,7 @@ Partial Public Class frmMainNew
                     ' stereo mixer deliver. The output rate is set separately through --resample.
                     _encoderHandle = BassEnc.BASS_Encode_Start(_mixerChannelHandle, "oggenc2.exe -Q --raw --raw-rate=" & logFrequency & " --raw-chan=" & chanCnt & " --raw-bits=" & bits & " --resample " & logFrequency & IIf(logChans = 1, " --downmix", "") & " -b " & logBitrate & " - -o """ & logFilename & """", BASSEncode.BASS_ENCODE_NOHEAD Or BASSEncode.BASS_ENCODE_FP_16BIT, Nothing, IntPtr.Zero)
 
-                Case 3
+                Case Encoder._LogAs.OPUS
 
                     logFilename = AppHelpers.PrepareFilename(logFilename & ".opus")
 
@@ -141,7 +141,7 @@ Partial Public Class frmMainNew
         Else
 
             ' Resets the poll time while no log file is being written.
-            _lastPollTime = "00:00:00"
+            _logStartTime = "00:00:00"
 
             If _mixerChannelHandle <> Nothing Then
                 BassMix.BASS_Mixer_ChannelRemove(_mixerChannelHandle)
@@ -157,8 +157,7 @@ Partial Public Class frmMainNew
 
         End If
 
-' This label is also reached on normal exit, so usage is logged on every call, not only after an
-' error.
+' This label is also reached on normal exit; LogError writes only when an error is set.
 ErrorHandler:
         AppHelpers.LogError(String.Concat(Reflection.MethodBase.GetCurrentMethod().DeclaringType.Name, " (", Reflection.MethodBase.GetCurrentMethod().Name, ")"), False, "", False)
     End Sub
@@ -301,18 +300,18 @@ ErrorHandler:
         AppHelpers.LogError(String.Concat(Reflection.MethodBase.GetCurrentMethod().DeclaringType.Name, " (", Reflection.MethodBase.GetCurrentMethod().Name, ")"), False, "", False)
     End Sub
 
-    Private Sub SetEncodersActive(Optional e As Boolean = False)
+    Private Sub SetEncodersActive(Optional startupOnly As Boolean = False)
 
         If Not AppHelpers.IsDebugMode() Then
             On Error GoTo ErrorHandler
         End If
 
         For Each es As ctlEncoder In pnlEncoders.Controls
-            ' With e True only encoders marked StartAtStartup are switched on; with e False all
-            ' are. Neither path switches any off.
-            If e AndAlso es.Encoder.StartAtStartup Then
+            ' With startupOnly True only encoders marked StartAtStartup are switched on; with it
+            ' False all are. Neither path switches any off.
+            If startupOnly AndAlso es.Encoder.StartAtStartup Then
                 es.tglActive.IsOn = True
-            ElseIf Not e Then
+            ElseIf Not startupOnly Then
                 es.tglActive.IsOn = True
             End If
         Next
@@ -333,7 +332,7 @@ ErrorHandler:
         Next
     End Function
 
-    Private Sub WriteFailureStatus(e As String)
+    Private Sub WriteFailureStatus(reason As String)
 
         If Not AppHelpers.IsDebugMode() Then
             On Error GoTo ErrorHandler
@@ -346,7 +345,7 @@ ErrorHandler:
         If System.IO.Directory.Exists(webFolder) Then
             ' Overwrites index.htm with plain text "FAIL (reason) (time)".
             Dim indexFile As New System.IO.StreamWriter(webFolder & "\index.htm")
-            indexFile.Write("FAIL (" & e & ") (" & Now & ")")
+            indexFile.Write("FAIL (" & reason & ") (" & Now & ")")
             indexFile.Close()
             indexFile.Dispose()
         End If
@@ -388,9 +387,9 @@ ErrorHandler:
         End If
 
         ' The control server runs whenever a control port is set; 0 turns it off.
-        Dim useControlCaptureServer As Boolean = Val(AppHelpers.ReadSetting("Settings", "CtrlPort", "8050")) > 0
+        Dim useControlServer As Boolean = Val(AppHelpers.ReadSetting("Settings", "CtrlPort", "8050")) > 0
 
-        If useControlCaptureServer Then
+        If useControlServer Then
             If CInt(AppHelpers.ReadSetting("Settings", "CtrlPort", "8050")) <> SockServer.ServerPort Then
                 If SockServer.IsActive Then
                     ' Control server start and stop failures are not reported to the user, unlike

@@ -37,7 +37,7 @@ Partial Public Class frmMainNew
     ''' <summary>
     ''' The emergency file's fade-out has ended: the stream is stopped and freed.
     ''' </summary>
-    Private Sub StreamLevel(handle As Integer, channel As Integer, data As Integer, user As IntPtr)
+    Private Sub OnEmergencyFadeEnded(handle As Integer, channel As Integer, data As Integer, user As IntPtr)
         _fadingOutEmergencyFile = False
         StopPlayback()
     End Sub

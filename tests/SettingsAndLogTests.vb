@@ -72,7 +72,7 @@ Public Class SettingsAndLogTests
                    Assert.Equal("-3", AppHost.AppHelpers.ReadSetting("Settings", "EmergencyFileDateAdd", ""))
                    Assert.Equal("1", AppHost.AppHelpers.ReadSetting("Settings", "EmergencyFileDateAddInterval", ""))
                    Assert.Equal("Speakers (stand-in)", AppHost.AppHelpers.ReadSetting("Settings", "OutputMonitor", ""))
-                   Assert.NotEqual(0, Ui.Field(Of Integer)(main, "_checkCount"))
+                   Assert.NotEqual(0, Ui.Field(Of Integer)(main, "_outputMonitorStream"))
 
                    Dim seen As String = Nothing
                    Ui.WhenShown(Of frmEmergencyFile)(Sub(d)
