@@ -78,12 +78,12 @@ Partial Public Class frmEncoder
 
         ' Matches on the stored device ID, not the list position, because the two can differ. If
         ' nothing matches, the current selection is kept.
-        Dim i2 As Integer = 0
+        Dim index As Integer = 0
         For Each d As DeviceItem In cboDevices.Properties.Items
             If d.GetDeviceIndex = E.DeviceIndex Then
-                cboDevices.SelectedIndex = i2
+                cboDevices.SelectedIndex = index
             End If
-            i2 += 1
+            index += 1
         Next
         ' Stored ASIO channels outside the current list are ignored, so a device with fewer
         ' channels leaves the selection unchanged.
@@ -112,9 +112,9 @@ Partial Public Class frmEncoder
         ' "host:8000".
         If txtSID.Text.Trim <> "" Then
             Select Case cboServerType.SelectedIndex
-                Case 1
+                Case Encoder._ServerType.ShoutCastV2
                     sChar = ","
-                Case 2 ' V2
+                Case Encoder._ServerType.IceCast
                     sChar = "/"
             End Select
         End If
@@ -245,7 +245,7 @@ Partial Public Class frmEncoder
 
 
     End Sub
-    Private Sub OnNoOpEvent2(sender As Object, e As EventArgs) Handles txtBillboardFile.EditValueChanged
+    Private Sub txtBillboardFile_EditValueChanged(sender As Object, e As EventArgs) Handles txtBillboardFile.EditValueChanged
 
     End Sub
     Private Sub BrowseBillboardFile(sender As Object, e As DevExpress.XtraEditors.Controls.ButtonPressedEventArgs) Handles txtBillboardFile.ButtonClick
@@ -269,7 +269,7 @@ Partial Public Class frmEncoder
 
     End Sub
 
-    Private Sub OnNoOpEvent3(sender As Object, e As EventArgs) Handles txtLogPath.EditValueChanged
+    Private Sub txtLogPath_EditValueChanged(sender As Object, e As EventArgs) Handles txtLogPath.EditValueChanged
 
     End Sub
     Private Sub BrowseLogFolder(sender As Object, e As DevExpress.XtraEditors.Controls.ButtonPressedEventArgs) Handles txtLogPath.ButtonClick
@@ -286,7 +286,7 @@ Partial Public Class frmEncoder
 
     End Sub
 
-    Private Sub OnNoOpEvent4(sender As Object, e As EventArgs) Handles txtDSPFilename.EditValueChanged
+    Private Sub txtDSPFilename_EditValueChanged(sender As Object, e As EventArgs) Handles txtDSPFilename.EditValueChanged
 
     End Sub
     Private Sub BrowseDspPlugin(sender As Object, e As DevExpress.XtraEditors.Controls.ButtonPressedEventArgs) Handles txtDSPFilename.ButtonClick
@@ -308,7 +308,7 @@ Partial Public Class frmEncoder
 
         End Using
     End Sub
-    Private Sub OnNoOpEvent5(sender As Object, e As EventArgs) Handles cmdLogSchedule.Click
+    Private Sub cmdLogSchedule_Click(sender As Object, e As EventArgs) Handles cmdLogSchedule.Click
 
     End Sub
     ''' <summary>
@@ -349,7 +349,7 @@ Partial Public Class frmEncoder
         End If
 
     End Sub
-    Private Sub OnRefreshClick(sender As Object, e As EventArgs) Handles cboCapture.SelectedIndexChanged
+    Private Sub cboCapture_SelectedIndexChanged(sender As Object, e As EventArgs) Handles cboCapture.SelectedIndexChanged
         RestoreChannelSelections()
     End Sub
     Private Sub DrawSeparatorLine(sender As Object, e As PaintEventArgs) Handles Me.Paint
@@ -384,56 +384,56 @@ Partial Public Class frmEncoder
         ' Username or Description, leave it False.
         Changed = True
     End Sub
-    Private Sub MarkAsChanged1(sender As Object, e As EventArgs) Handles cboEncodeType.SelectedIndexChanged
+    Private Sub cboEncodeType_SelectedIndexChanged(sender As Object, e As EventArgs) Handles cboEncodeType.SelectedIndexChanged
         Changed = True
     End Sub
     Private Sub txtStreamURL_EditValueChanged(sender As Object, e As EventArgs) Handles txtStreamURL.EditValueChanged
         Changed = True
     End Sub
-    Private Sub MarkAsChanged3(sender As Object, e As EventArgs) Handles spnPort.EditValueChanged
+    Private Sub spnPort_EditValueChanged(sender As Object, e As EventArgs) Handles spnPort.EditValueChanged
         Changed = True
     End Sub
-    Private Sub MarkAsChanged4(sender As Object, e As EventArgs) Handles txtSID.EditValueChanged
+    Private Sub txtSID_EditValueChanged(sender As Object, e As EventArgs) Handles txtSID.EditValueChanged
         Changed = True
     End Sub
-    Private Sub MarkAsChanged5(sender As Object, e As EventArgs) Handles txtPassword.EditValueChanged
+    Private Sub txtPassword_EditValueChanged(sender As Object, e As EventArgs) Handles txtPassword.EditValueChanged
         Changed = True
     End Sub
-    Private Sub MarkAsChanged6(sender As Object, e As EventArgs) Handles cboBitrate.SelectedIndexChanged
+    Private Sub cboBitrate_SelectedIndexChanged(sender As Object, e As EventArgs) Handles cboBitrate.SelectedIndexChanged
         Changed = True
     End Sub
-    Private Sub MarkAsChanged7(sender As Object, e As EventArgs) Handles cboFrequency.SelectedIndexChanged
+    Private Sub cboFrequency_SelectedIndexChanged(sender As Object, e As EventArgs) Handles cboFrequency.SelectedIndexChanged
         Changed = True
     End Sub
-    Private Sub MarkAsChanged8(sender As Object, e As EventArgs) Handles cboChannels.SelectedIndexChanged
+    Private Sub cboChannels_SelectedIndexChanged(sender As Object, e As EventArgs) Handles cboChannels.SelectedIndexChanged
         Changed = True
     End Sub
-    Private Sub MarkAsChanged9(sender As Object, e As EventArgs) Handles txtTitle.EditValueChanged
+    Private Sub txtTitle_EditValueChanged(sender As Object, e As EventArgs) Handles txtTitle.EditValueChanged
         Changed = True
     End Sub
-    Private Sub MarkAsChanged10(sender As Object, e As EventArgs) Handles txtWebURL.EditValueChanged
+    Private Sub txtWebURL_EditValueChanged(sender As Object, e As EventArgs) Handles txtWebURL.EditValueChanged
         Changed = True
     End Sub
-    Private Sub MarkAsChanged11(sender As Object, e As EventArgs) Handles txtGenre.EditValueChanged
+    Private Sub txtGenre_EditValueChanged(sender As Object, e As EventArgs) Handles txtGenre.EditValueChanged
         Changed = True
     End Sub
-    Private Sub MarkAsChanged12(sender As Object, e As EventArgs) Handles chkPublic.CheckedChanged
+    Private Sub chkPublic_CheckedChanged(sender As Object, e As EventArgs) Handles chkPublic.CheckedChanged
         Changed = True
     End Sub
     Private Sub UpdateStatsPanelVisibility(sender As Object, e As EventArgs) Handles rdoStats.SelectedIndexChanged
         ' The stats panel is visible only for option index 1.
         pnlStats.Visible = rdoStats.SelectedIndex = 1
     End Sub
-    Private Sub OnNoOpPaint(sender As Object, e As PaintEventArgs) Handles pageStation.Paint
+    Private Sub pageStation_Paint(sender As Object, e As PaintEventArgs) Handles pageStation.Paint
 
     End Sub
-    Private Sub MarkAsChanged13(sender As Object, e As EventArgs) Handles chkDelayMetaData.CheckedChanged
+    Private Sub chkDelayMetaData_CheckedChanged(sender As Object, e As EventArgs) Handles chkDelayMetaData.CheckedChanged
         Changed = True
     End Sub
-    Private Sub MarkAsChanged14(sender As Object, e As EventArgs) Handles spnDelayMetaData.EditValueChanged
+    Private Sub spnDelayMetaData_EditValueChanged(sender As Object, e As EventArgs) Handles spnDelayMetaData.EditValueChanged
         Changed = True
     End Sub
-    Private Sub MarkAsChanged15(sender As Object, e As EventArgs) Handles chkUseDSP.CheckedChanged
+    Private Sub chkUseDSP_CheckedChanged(sender As Object, e As EventArgs) Handles chkUseDSP.CheckedChanged
         Changed = True
     End Sub
 End Class
