@@ -35,7 +35,7 @@ Public Class Encoder
     Dim EmergencyMixer As Integer = 0
     Dim AnyFileMixer As Integer = 0
     Dim RecordChannel As Integer = 0
-    Dim wMyChan As Integer = 0
+    Dim CastEncoder As Integer = 0
     Public EncoderLog As Integer = 0
     Dim bCheckedSilence As Boolean = False
     Dim bAsioMode As Boolean = True
@@ -47,7 +47,7 @@ Public Class Encoder
     Dim bStoppingEmerg As Boolean = False
     Dim bStoppingAnyFile As Boolean = False
     Public CastingStatus As Integer = 0
-    Dim tmrSilenceDetect As Date
+    Dim SilenceDeadline As Date
 
     ' Aux file, emergency file and test tone decode sources
     Dim AnyFileChans As Integer() = New Integer(1) {}
@@ -68,9 +68,9 @@ Public Class Encoder
     ''' </summary>
     Dim tonefile As STREAMPROC
     Dim recproc As RECORDPROC
-    Dim lolProc As ENCODEPROC
+    Dim encodeProc As ENCODEPROC
     Dim gainSync As SYNCPROC
-    Dim txtsrv As SYNCPROC
+    Dim stallSync As SYNCPROC
     Dim encNotify As ENCODENOTIFYPROC
     Dim encNotifyLog As ENCODENOTIFYPROC
 
@@ -248,7 +248,7 @@ Catch_Exception:
 
     Public ReadOnly Property EncoderHandle As Integer
         Get
-            Return wMyChan
+            Return CastEncoder
         End Get
     End Property
 
@@ -344,13 +344,13 @@ Catch_Exception:
         If Not AppHelpers.IsDebugMode() Then On Error GoTo Catch_Exception
         encNotify = New ENCODENOTIFYPROC(AddressOf DoSync)
         encNotifyLog = New ENCODENOTIFYPROC(AddressOf DoSyncLog)
-        lolProc = New ENCODEPROC(AddressOf DoEncode)
+        encodeProc = New ENCODEPROC(AddressOf DoEncode)
         recproc = New RECORDPROC(AddressOf DoRecord)
         EmergencyFileSyncProc = New SYNCPROC(AddressOf EmergencyFileMixer_sync)
         AnyFileSyncProc = New SYNCPROC(AddressOf AnyFileMixer_sync)
-        gainSync = New SYNCPROC(AddressOf txtsrvGain)
-        txtsrv = New SYNCPROC(AddressOf txtsrv_sync)
-        tmrSilenceDetect = DateAndTime.Now.AddSeconds(_SilenceLength)
+        gainSync = New SYNCPROC(AddressOf RestoreInputVolume)
+        stallSync = New SYNCPROC(AddressOf OnSyncStalled)
+        SilenceDeadline = DateAndTime.Now.AddSeconds(_SilenceLength)
         bkgCheckConnection.WorkerReportsProgress = True
         bkgCheckConnection.WorkerSupportsCancellation = True
         bkgMetaFile.WorkerReportsProgress = True
@@ -448,17 +448,17 @@ Catch_Exception:
         End If
         Un4seen.BassAsio.BassAsio.BASS_ASIO_Free()
         Un4seen.Bass.Bass.BASS_Free()
-        lolProc = Nothing
+        encodeProc = Nothing
         recproc = Nothing
         encNotify = Nothing
         encNotifyLog = Nothing
         bToneDSP = Nothing
-        txtsrv = Nothing
+        stallSync = Nothing
 Catch_Exception:
         AppHelpers.LogError(MethodBase.GetCurrentMethod().DeclaringType.Name & " (" & MethodBase.GetCurrentMethod().Name & ")", False, "", False)
     End Sub
 
-    Private Sub txtsrv_sync(ByVal Handle As Integer, ByVal channel As Integer, ByVal data As Integer, ByVal user As IntPtr)
+    Private Sub OnSyncStalled(ByVal Handle As Integer, ByVal channel As Integer, ByVal data As Integer, ByVal user As IntPtr)
         ' here we're just sending the sync to the UI
         If Not AppHelpers.IsDebugMode() Then On Error Resume Next
         RaiseEvent Message("Sync Stalled")
@@ -468,7 +468,7 @@ Catch_Exception:
     ''' The input is restored to full volume over 1 s. The emergency file is left alone if it is
     ''' already sliding, so a fade-out in progress is not reversed.
     ''' </summary>
-    Private Sub txtsrvGain(ByVal Handle As Integer, ByVal channel As Integer, ByVal data As Integer, ByVal user As IntPtr)
+    Private Sub RestoreInputVolume(ByVal Handle As Integer, ByVal channel As Integer, ByVal data As Integer, ByVal user As IntPtr)
         If Not AppHelpers.IsDebugMode() Then On Error GoTo Catch_Exception
         Bass.BASS_ChannelSlideAttribute(RChan, BASSAttribute.BASS_ATTRIB_VOL, 1, 1000)
         If Bass.BASS_ChannelIsSliding(EmergencyMixer, BASSAttribute.BASS_ATTRIB_VOL) = False Then Bass.BASS_ChannelSlideAttribute(EmergencyMixer, BASSAttribute.BASS_ATTRIB_VOL, 1, 1000)
@@ -498,8 +498,8 @@ Catch_Exception:
     ''' Paused or stalled counts as active.
     ''' </summary>
     Public Function IsActive() As Boolean
-        If wMyChan > 0 AndAlso CastStarting = 0 Then
-            Return BassEnc.BASS_Encode_IsActive(wMyChan) <> BASSActive.BASS_ACTIVE_STOPPED
+        If CastEncoder > 0 AndAlso CastStarting = 0 Then
+            Return BassEnc.BASS_Encode_IsActive(CastEncoder) <> BASSActive.BASS_ACTIVE_STOPPED
         Else
             Return False
         End If
@@ -530,10 +530,10 @@ Catch_Exception:
 
         ' The notify callback is detached before the old encoder stops so it cannot fire for a
         ' handle about to be replaced.
-        If wMyChan <> 0 Then
-            BassEnc.BASS_Encode_SetNotify(wMyChan, Nothing, IntPtr.Zero)
-            BassEnc.BASS_Encode_Stop(wMyChan)
-            wMyChan = 0
+        If CastEncoder <> 0 Then
+            BassEnc.BASS_Encode_SetNotify(CastEncoder, Nothing, IntPtr.Zero)
+            BassEnc.BASS_Encode_Stop(CastEncoder)
+            CastEncoder = 0
         End If
 
         If MyMixerChan = 0 Then
@@ -635,20 +635,20 @@ Catch_Exception:
         ' before it reaches the encoder. BASS_ENCODE_LIMIT holds encoding to real-time speed.
         Select Case DeviceType
             Case _DeviceType.WASAPI
-                wMyChan = BassEnc.BASS_Encode_Start(CastingMixer, MP3File, BASSEncode.BASS_ENCODE_NOHEAD Or BASSEncode.BASS_ENCODE_FP_16BIT Or BASSEncode.BASS_ENCODE_LIMIT, lolProc, IntPtr.Zero)
+                CastEncoder = BassEnc.BASS_Encode_Start(CastingMixer, MP3File, BASSEncode.BASS_ENCODE_NOHEAD Or BASSEncode.BASS_ENCODE_FP_16BIT Or BASSEncode.BASS_ENCODE_LIMIT, encodeProc, IntPtr.Zero)
             Case _DeviceType.ASIO
-                wMyChan = BassEnc.BASS_Encode_Start(CastingMixer, MP3File, BASSEncode.BASS_ENCODE_NOHEAD Or BASSEncode.BASS_ENCODE_FP_16BIT Or BASSEncode.BASS_ENCODE_LIMIT, lolProc, IntPtr.Zero)
+                CastEncoder = BassEnc.BASS_Encode_Start(CastingMixer, MP3File, BASSEncode.BASS_ENCODE_NOHEAD Or BASSEncode.BASS_ENCODE_FP_16BIT Or BASSEncode.BASS_ENCODE_LIMIT, encodeProc, IntPtr.Zero)
             Case Else
-                wMyChan = BassEnc.BASS_Encode_Start(CastingMixer, MP3File, BASSEncode.BASS_ENCODE_NOHEAD Or BASSEncode.BASS_ENCODE_LIMIT, lolProc, IntPtr.Zero)
+                CastEncoder = BassEnc.BASS_Encode_Start(CastingMixer, MP3File, BASSEncode.BASS_ENCODE_NOHEAD Or BASSEncode.BASS_ENCODE_LIMIT, encodeProc, IntPtr.Zero)
         End Select
 
-        If Not IsNothing(encNotify) Then BassEnc.BASS_Encode_SetNotify(wMyChan, encNotify, IntPtr.Zero)
+        If Not IsNothing(encNotify) Then BassEnc.BASS_Encode_SetNotify(CastEncoder, encNotify, IntPtr.Zero)
 
         If StreamURL.Trim.StartsWith("0.0.0.0") Or StreamURL.Trim.StartsWith(":") Then
-            CastInit = CBool(BassEnc.BASS_Encode_ServerInit(wMyChan, "0.0.0.0:" & AppHelpers.GetIPPort(StreamURL.Trim), 64000, 64000, BASSEncodeServer.BASS_ENCODE_SERVER_DEFAULT, Nothing, IntPtr.Zero))
+            CastInit = CBool(BassEnc.BASS_Encode_ServerInit(CastEncoder, "0.0.0.0:" & AppHelpers.GetIPPort(StreamURL.Trim), 64000, 64000, BASSEncodeServer.BASS_ENCODE_SERVER_DEFAULT, Nothing, IntPtr.Zero))
         Else
             ' With no username only the password is sent; otherwise "user:pass" is sent.
-            CastInit = BassEnc.BASS_Encode_CastInit(wMyChan, StreamURL.Trim, CStr(IIf(Username.Trim = "", Password.Trim, Username.Trim & ":" & Password.Trim)), Encodeas, Name, WebURL, Genre, Description, Nothing, Bitrate, IsPublic)
+            CastInit = BassEnc.BASS_Encode_CastInit(CastEncoder, StreamURL.Trim, CStr(IIf(Username.Trim = "", Password.Trim, Username.Trim & ":" & Password.Trim)), Encodeas, Name, WebURL, Genre, Description, Nothing, Bitrate, IsPublic)
         End If
 
         ' The error is read whether or not init succeeded. Only the listed codes get text, so any
@@ -668,13 +668,13 @@ Catch_Exception:
                 LastError = "Password invalid. Access denied."
         End Select
 
-        BassEnc.BASS_Encode_SetPaused(wMyChan, False)
+        BassEnc.BASS_Encode_SetPaused(CastEncoder, False)
         ' A failed connect still reaches the reconnect worker start below. CastingStatus stays 1,
         ' so with AutoReconnect on the worker retries every 5 s.
         If CastInit = False Then
-            BassEnc.BASS_Encode_SetNotify(wMyChan, Nothing, IntPtr.Zero)
-            BassEnc.BASS_Encode_Stop(wMyChan)
-            wMyChan = 0
+            BassEnc.BASS_Encode_SetNotify(CastEncoder, Nothing, IntPtr.Zero)
+            BassEnc.BASS_Encode_Stop(CastEncoder)
+            CastEncoder = 0
             tdMetaFile = #12:00:00 AM#
             bkgMetaFile.CancelAsync()
             RaiseEvent Message(Description & " Couldn't Connect - " & LastError)
@@ -688,7 +688,7 @@ Catch_Exception:
             End If
             ' Restarting the silence deadline stops the quiet gap during reconnect from being
             ' reported as silence.
-            tmrSilenceDetect = DateAndTime.Now.AddSeconds(_SilenceLength)
+            SilenceDeadline = DateAndTime.Now.AddSeconds(_SilenceLength)
             bCheckedSilence = False
 
             ' This address is the baseline for the IP-change check in the reconnect worker.
@@ -721,10 +721,10 @@ Catch_Exception:
         CastingStatus = 0
         bkgMetaFile.CancelAsync()
         tdMetaFile = #12:00:00 AM#
-        If wMyChan <> 0 Then
-            BassEnc.BASS_Encode_SetNotify(wMyChan, Nothing, IntPtr.Zero)
-            BassEnc.BASS_Encode_Stop(wMyChan)
-            wMyChan = 0
+        If CastEncoder <> 0 Then
+            BassEnc.BASS_Encode_SetNotify(CastEncoder, Nothing, IntPtr.Zero)
+            BassEnc.BASS_Encode_Stop(CastEncoder)
+            CastEncoder = 0
         End If
 
         If CastingMixer <> 0 Then
@@ -897,7 +897,7 @@ Catch_Exception:
 
         If TestToneChan <> 0 Then
             BassMix.BASS_Mixer_ChannelPlay(TestToneChan)
-            ' When the tone ends, txtsrvGain brings the input and emergency levels back from the
+            ' When the tone ends, RestoreInputVolume brings the input and emergency levels back from the
             ' 0.2 duck set below.
             Bass.BASS_ChannelSetSync(TestToneChan, BASSSync.BASS_SYNC_END Or BASSSync.BASS_SYNC_MIXTIME, 0, gainSync, IntPtr.Zero)
             Bass.BASS_ChannelSlideAttribute(RChan, BASSAttribute.BASS_ATTRIB_VOL, 0.2, 500)
@@ -1075,14 +1075,14 @@ Catch_Exception:
             If bkgLevelUpdate.CancellationPending = True Then
                 Exit Do
             Else
-                Dim SLPData2 As New LevelSample
-                SLPData2.LeftLevel = SecondaryVUMeter.LevelL
-                SLPData2.RightLevel = SecondaryVUMeter.LevelR
+                Dim levels As New LevelSample
+                levels.LeftLevel = SecondaryVUMeter.LevelL
+                levels.RightLevel = SecondaryVUMeter.LevelR
                 ' mCastingLevel comes from the meter on RChan, the raw input. Aux, test-tone and
                 ' emergency audio join the mixers later, so they never count as sound for silence
                 ' detection.
                 mCastingLevel = Math.Max(PrimaryVUMeter.LevelL, PrimaryVUMeter.LevelR)
-                bkgLevelUpdate.ReportProgress(10, SLPData2)
+                bkgLevelUpdate.ReportProgress(10, levels)
             End If
             Threading.Thread.Sleep(80)
         Loop
@@ -1094,8 +1094,8 @@ Catch_Exception:
     Private Sub bkgLevelUpdate_ProgressChanged(sender As Object, e As ProgressChangedEventArgs) Handles bkgLevelUpdate.ProgressChanged
         On Error Resume Next
         If e.ProgressPercentage = 10 Then
-            Dim SLPData As LevelSample = e.UserState
-            RaiseEvent RecordLevel(SLPData.LeftLevel, SLPData.RightLevel)
+            Dim levels As LevelSample = e.UserState
+            RaiseEvent RecordLevel(levels.LeftLevel, levels.RightLevel)
         End If
     End Sub
 
@@ -1108,7 +1108,7 @@ Catch_Exception:
             ' for 5 s in a row.
             If SilenceDetection AndAlso EncodersRunning Then
                 If mCastingLevel > SilenceThreshold Then
-                    tmrSilenceDetect = DateAndTime.Now.AddSeconds(_SilenceLength)
+                    SilenceDeadline = DateAndTime.Now.AddSeconds(_SilenceLength)
                     ' If silence had been reported, this call takes SilenceDetect's sound branch,
                     ' which raises "Audio Detected" and fades out the emergency file.
                     If bCheckedSilence Then SilenceDetect()
@@ -1117,14 +1117,14 @@ Catch_Exception:
 
                 ' This fires once per quiet stretch because bCheckedSilence stays True until sound
                 ' returns.
-                If DateTime.Compare(DateAndTime.Now(), tmrSilenceDetect) > 0 And bCheckedSilence = False Then
+                If DateTime.Compare(DateAndTime.Now(), SilenceDeadline) > 0 And bCheckedSilence = False Then
                     SilenceDetect()
                     bCheckedSilence = True
                 End If
             Else
                 ' While detection is off or encoders are stopped, the deadline keeps moving, so
                 ' switching detection on does not report silence at once.
-                tmrSilenceDetect = DateAndTime.Now.AddSeconds(_SilenceLength)
+                SilenceDeadline = DateAndTime.Now.AddSeconds(_SilenceLength)
                 bCheckedSilence = False
             End If
         End If
@@ -1303,7 +1303,7 @@ Catch_Exception:
             Bass.BASS_StreamFree(EmergencyMixer)
             EmergencyMixer = 0
             bStoppingEmerg = False
-            tmrSilenceDetect = DateAndTime.Now.AddSeconds(_SilenceLength)
+            SilenceDeadline = DateAndTime.Now.AddSeconds(_SilenceLength)
             bCheckedSilence = False
         End If
 
@@ -1323,7 +1323,7 @@ Catch_Exception:
         Dim PeakListeners As Integer = 0
         Dim WebData As String = ""
 
-        If wMyChan <> 0 Then
+        If CastEncoder <> 0 Then
             Dim nPos As Integer
             Dim nPos2 As Integer
             Dim sName As String
@@ -1337,7 +1337,7 @@ Catch_Exception:
                     ' Shoutcast stats come from BASS with the cast password, and the numbers are
                     ' cut out between the tags. A tag found at index 0 is ignored because of the >
                     ' 0 test.
-                    WebData = BassEnc.BASS_Encode_CastGetStats(wMyChan, BASSEncodeStats.BASS_ENCODE_STATS_SHOUT, Password)
+                    WebData = BassEnc.BASS_Encode_CastGetStats(CastEncoder, BASSEncodeStats.BASS_ENCODE_STATS_SHOUT, Password)
                     If WebData IsNot Nothing Then
                         ' start of listener count
                         sName = sCL
@@ -1466,7 +1466,7 @@ Catch_Exception:
             ret = True
         Else
             If IgnoreRaiseEvent = False Then RaiseEvent Message(Description & " Meta Sent '" & Title & "'")
-            ret = BassEnc.BASS_Encode_CastSetTitle(wMyChan, Encoder.GetBytes(Title), Nothing)
+            ret = BassEnc.BASS_Encode_CastSetTitle(CastEncoder, Encoder.GetBytes(Title), Nothing)
             bkgMetaFile.ReportProgress(10, Description & " Meta Sent '" & Title & "'")
         End If
         Return ret
@@ -1494,7 +1494,7 @@ Catch_Exception:
                 tmrDelayList.Remove(itm.Key)
                 Dim Encoder As System.Text.Encoding = System.Text.Encoding.UTF8
 
-                BassEnc.BASS_Encode_CastSetTitle(wMyChan, Encoder.GetBytes(itm.Value), Nothing)
+                BassEnc.BASS_Encode_CastSetTitle(CastEncoder, Encoder.GetBytes(itm.Value), Nothing)
                 If IgnoreRaiseEvent = False Then RaiseEvent Message(Description & " Meta Sent '" & itm.Value & "'")
                 bkgMetaFile.ReportProgress(10, Description & " Meta Sent '" & itm.Value & "'")
             End If
@@ -1578,7 +1578,7 @@ Catch_Exception:
         While bkgCheckConnection.CancellationPending = False And CastingStatus <> 0
             Threading.Thread.Sleep(5000)
             If Not bkgCheckConnection.CancellationPending And CastingStatus <> 0 Then
-                If BassEnc.BASS_Encode_IsActive(wMyChan) = BASSActive.BASS_ACTIVE_STOPPED Then
+                If BassEnc.BASS_Encode_IsActive(CastEncoder) = BASSActive.BASS_ACTIVE_STOPPED Then
                     bkgCheckConnection.ReportProgress(10, Description & " Encoder has stopped. Trying to reconnect...")
                     StartCasting(AppHelpers.MixerChannel)
                 ElseIf CheckIpEnable Then

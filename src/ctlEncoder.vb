@@ -69,7 +69,7 @@ Public Class ctlEncoder
     Private WithEvents _ConnectionTimer As New Timer
 
 
-    Private WithEvents IconBackgroundWorker As New System.ComponentModel.BackgroundWorker
+    Private WithEvents CastingWorker As New System.ComponentModel.BackgroundWorker
 
     Private WithEvents UptimeTimer As New System.Windows.Forms.Timer
 
@@ -114,7 +114,7 @@ Public Class ctlEncoder
     End Sub
 
 
-    Private Sub IconAnimation(Optional ByVal Active As Boolean = False)
+    Private Sub RefreshStatus(Optional ByVal Active As Boolean = False)
         Try
             ' Green means the encoder is active with the switch on. Amber means the switch is on
             ' but the encoder is not yet active. Red means the switch is off.
@@ -222,21 +222,21 @@ Public Class ctlEncoder
                     ' RunWorkerAsync throws while the worker is busy, so wait for the previous run
                     ' to end. IsBusy only clears once completion has been posted to the UI thread,
                     ' so without DoEvents this loop would never exit.
-                    While IconBackgroundWorker.IsBusy
+                    While CastingWorker.IsBusy
                         Application.DoEvents()
                     End While
 
-                    IconBackgroundWorker.RunWorkerAsync()
+                    CastingWorker.RunWorkerAsync()
 
-                    IconAnimation(True)
+                    RefreshStatus(True)
                     ' This event, and Encoder_Off, pass the switch as sender, not the row.
                     RaiseEvent Encoder_On(sender, e)
                 Else
                     ' Cancel, then pump messages until RunWorkerCompleted has run StopCasting.
                     ' Encoder_Off is therefore raised only after casting has stopped.
-                    IconBackgroundWorker.CancelAsync()
+                    CastingWorker.CancelAsync()
 
-                    While IconBackgroundWorker.IsBusy
+                    While CastingWorker.IsBusy
                         Application.DoEvents()
                     End While
 
@@ -248,7 +248,7 @@ Public Class ctlEncoder
             ' switch is off, a single refresh shows the red LED and hides the listener figures.
             _ConnectionTimer.Enabled = sender.ison
             If Not _ConnectionTimer.Enabled Then
-                IconAnimation()
+                RefreshStatus()
             End If
 
             Active = sender.ison
@@ -269,8 +269,8 @@ Public Class ctlEncoder
         _ConnectionTimer.Interval = 250
         _ConnectionTimer.Enabled = False
 
-        IconBackgroundWorker.WorkerSupportsCancellation = True
-        IconBackgroundWorker.WorkerReportsProgress = True
+        CastingWorker.WorkerSupportsCancellation = True
+        CastingWorker.WorkerReportsProgress = True
 
         Encoder.DisableTimers()
 
@@ -339,7 +339,7 @@ Public Class ctlEncoder
 
 
     Private Sub _ConnectionTimer_Tick(sender As Object, e As EventArgs) Handles _ConnectionTimer.Tick
-        IconAnimation()
+        RefreshStatus()
     End Sub
     Private Sub Encoder_Message(ByRef Message As String) Handles Encoder.Message
         ' =========================================================
@@ -350,7 +350,7 @@ Public Class ctlEncoder
         ' An unnamed thread hands the message to the worker's ReportProgress, so ProgressChanged
         ' shows it on the UI thread. This relies on WorkerReportsProgress being set in New.
         If Threading.Thread.CurrentThread.Name = "" Then
-            IconBackgroundWorker.ReportProgress(10, Message)
+            CastingWorker.ReportProgress(10, Message)
         Else
             AppHelpers.WriteLog(Message, True, True)
         End If
@@ -361,11 +361,11 @@ Public Class ctlEncoder
     ''' every 100 ms. StopCasting runs in RunWorkerCompleted, so it also runs when StartCasting
     ''' throws.
     ''' </summary>
-    Private Sub IconBackgroundWorker_DoWork(sender As Object, e As System.ComponentModel.DoWorkEventArgs) Handles IconBackgroundWorker.DoWork
+    Private Sub CastingWorker_DoWork(sender As Object, e As System.ComponentModel.DoWorkEventArgs) Handles CastingWorker.DoWork
         ' Do some time-consuming work on this thread.
         Try
             Encoder.StartCasting(AppHelpers.MixerChannel)
-            While Not IconBackgroundWorker.CancellationPending
+            While Not CastingWorker.CancellationPending
 
                 Threading.Thread.Sleep(100)
 
@@ -377,15 +377,15 @@ Public Class ctlEncoder
         End Try
     End Sub
 
-    Private Sub IconBackgroundWorker_ProgressChanged(sender As Object, e As System.ComponentModel.ProgressChangedEventArgs) _
-        Handles IconBackgroundWorker.ProgressChanged
+    Private Sub CastingWorker_ProgressChanged(sender As Object, e As System.ComponentModel.ProgressChangedEventArgs) _
+        Handles CastingWorker.ProgressChanged
 
         AppHelpers.WriteLog(e.UserState, True, True)
 
     End Sub
 
 
-    Private Sub IconBackgroundWorker_RunWorkerCompleted(sender As Object, e As System.ComponentModel.RunWorkerCompletedEventArgs) Handles IconBackgroundWorker.RunWorkerCompleted
+    Private Sub CastingWorker_RunWorkerCompleted(sender As Object, e As System.ComponentModel.RunWorkerCompletedEventArgs) Handles CastingWorker.RunWorkerCompleted
 
         Encoder.StopCasting()
 
