@@ -64,26 +64,26 @@ Public Class ConvertAudio
         ' WAV.
         Select Case IO.Path.GetExtension(mstrFilenameDest).ToUpper
             Case ".MP3"
-                Dim lame As New EncoderLAME(CInt(0)) With {
+                Dim lame As New EncoderLAME(0) With {
                     .LAME_PresetName = "standard", ' choose a preset
                     .InputFile = mstrFilenameSrc,
                     .OutputFile = mstrFilenameDest
                 }
                 mblnStatus = BaseEncoder.EncodeFile(lame, AddressOf SetProgress, True, False, True, -1, -1)
             Case ".M4A"
-                Dim faac As New EncoderFAAC(CInt(0)) With {
+                Dim faac As New EncoderFAAC(0) With {
                     .Force16Bit = True, ' force 16-bit data
                     .FAAC_WrapMP4 = True ' wrap the FAAC output in an MP4 container, change to Extension of .m4a
                 }
                 mblnStatus = BaseEncoder.EncodeFile(mstrFilenameSrc, mstrFilenameDest, faac, AddressOf SetProgress, True, False, True, -1, -1)
             Case ".AAC"
-                Dim faac2 As New EncoderFAAC(CInt(0)) With {
+                Dim rawAac As New EncoderFAAC(0) With {
                     .Force16Bit = True, ' force 16-bit data
                     .FAAC_WrapMP4 = False ' no MP4 wrapping = raw AAC output, change to Extension of .aac
                 }
-                mblnStatus = BaseEncoder.EncodeFile(mstrFilenameSrc, mstrFilenameDest, faac2, AddressOf SetProgress, True, False, True, -1, -1)
+                mblnStatus = BaseEncoder.EncodeFile(mstrFilenameSrc, mstrFilenameDest, rawAac, AddressOf SetProgress, True, False, True, -1, -1)
             Case Else
-                Dim enc As New EncoderWAV(CInt(0)) With {
+                Dim enc As New EncoderWAV(0) With {
                     .WAV_BitsPerSample = 16
                 }
                 mblnStatus = BaseEncoder.EncodeFile(mstrFilenameSrc, mstrFilenameDest, enc, AddressOf SetProgress, True, False, True, -1, -1)

@@ -3,7 +3,7 @@ Imports System.Windows.Forms
 ''' Holds one audio device's details for device lists. ToString returns only the name, so list
 ''' controls show the name.
 ''' </summary>
-Public Class DeviceInfo2
+Public Class DeviceInfo
     Dim m_Name As String
     Dim m_Index As Integer
     Dim m_DriverType As DriverType

@@ -24,7 +24,7 @@ Public Class EmailClass
     Public EmailRecipientsTo As String = ""
     Public EmailRecipientsTo2 As String = ""
     Public EmailRecipientsCC As String = ""
-    Public EmailRecpieintsBCC As String = ""
+    Public EmailRecipientsBCC As String = ""
 
     Public EmailMessagePriority As EnumMailMessagePriority = EnumMailMessagePriority.Normal
 
@@ -280,7 +280,7 @@ Public Class EmailClass
         ' do not use Base64 or MIME encoding methods with this method.
         '==============================================================================================
 
-        If Not m_WebMail.ComposeMessage(mstrEmailFromName & " <" & mstrEmailFromAddress & ">", EmailRecipientsTo, EmailRecipientsCC, EmailRecpieintsBCC, EmailSubject, "", EmailBody) Then
+        If Not m_WebMail.ComposeMessage(mstrEmailFromName & " <" & mstrEmailFromAddress & ">", EmailRecipientsTo, EmailRecipientsCC, EmailRecipientsBCC, EmailSubject, "", EmailBody) Then
             LastError = CStr(m_WebMail.LastError)
             ComposeEmailMessage = False
         Else

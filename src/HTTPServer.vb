@@ -8,7 +8,7 @@ Public Class HTTPServer
     Private disposedValue As Boolean
     Private bgwBackGroundWorker As BackgroundWorker = New System.ComponentModel.BackgroundWorker
 
-    Public Event DataReceived(Data As String, CLlientID As Integer)
+    Public Event DataReceived(Data As String, ClientID As Integer)
 
     Public Sub New()
 

@@ -51,21 +51,21 @@ Public Module StringExtensions
         Dim AES As New RijndaelManaged
 
 
-        Dim Hash_SHA256 As New MD5CryptoServiceProvider
+        Dim md5 As New MD5CryptoServiceProvider
         Dim res As String = ""
 
 
         Try
 
             Dim hash(31) As Byte
-            Dim temp As Byte() = Hash_SHA256.ComputeHash(System.Text.ASCIIEncoding.ASCII.GetBytes(pass))
+            Dim temp As Byte() = md5.ComputeHash(System.Text.ASCIIEncoding.ASCII.GetBytes(pass))
             Array.Copy(temp, 0, hash, 0, 16)
             Array.Copy(temp, 0, hash, 15, 16)
             AES.Key = hash
             AES.Mode = CipherMode.ECB
-            Dim DESEncrypter As ICryptoTransform = AES.CreateEncryptor
+            Dim encryptor As ICryptoTransform = AES.CreateEncryptor
             Dim Buffer As Byte() = System.Text.Encoding.UTF8.GetBytes(input)
-            res = Convert.ToBase64String(DESEncrypter.TransformFinalBlock(Buffer, 0, Buffer.Length))
+            res = Convert.ToBase64String(encryptor.TransformFinalBlock(Buffer, 0, Buffer.Length))
         Catch ex As Exception
 
         End Try
@@ -76,19 +76,19 @@ Public Module StringExtensions
     <System.Runtime.CompilerServices.Extension()>
     Public Function Decrypt(ByVal input As String, ByVal pass As String) As String
         Dim AES As New RijndaelManaged
-        Dim Hash_SHA256 As New MD5CryptoServiceProvider
+        Dim md5 As New MD5CryptoServiceProvider
         Dim res As String = ""
         Try
 
             Dim hash(31) As Byte
-            Dim temp As Byte() = Hash_SHA256.ComputeHash(System.Text.ASCIIEncoding.ASCII.GetBytes(pass))
+            Dim temp As Byte() = md5.ComputeHash(System.Text.ASCIIEncoding.ASCII.GetBytes(pass))
             Array.Copy(temp, 0, hash, 0, 16)
             Array.Copy(temp, 0, hash, 15, 16)
             AES.Key = hash
             AES.Mode = CipherMode.ECB
-            Dim DESDecrypter As ICryptoTransform = AES.CreateDecryptor
+            Dim decryptor As ICryptoTransform = AES.CreateDecryptor
             Dim Buffer As Byte() = Convert.FromBase64String(input)
-            res = System.Text.Encoding.UTF8.GetString(DESDecrypter.TransformFinalBlock(Buffer, 0, Buffer.Length))
+            res = System.Text.Encoding.UTF8.GetString(decryptor.TransformFinalBlock(Buffer, 0, Buffer.Length))
         Catch ex As Exception
 
         End Try

@@ -221,12 +221,12 @@ Public Class WeekdayGrid
         Set
             _CheckedImage = Value
             ' Disabled painting uses this darkened copy. A Nothing image gives a Nothing copy.
-            _CheckedImageBrightune = Brightness(Value, -50)
+            _CheckedImageDimmed = Brightness(Value, -50)
             Invalidate()
         End Set
     End Property
     Private _CheckedImage As Image = Nothing
-    Private _CheckedImageBrightune As Image = Nothing
+    Private _CheckedImageDimmed As Image = Nothing
 
     ''' <summary>
     ''' Color to be used as bullets when checked
@@ -263,12 +263,12 @@ Public Class WeekdayGrid
         End Get
         Set
             _UnCheckedImage = Value
-            _UnCheckedImageBrightune = Brightness(Value, -50)
+            _UnCheckedImageDimmed = Brightness(Value, -50)
             Invalidate()
         End Set
     End Property
     Private _UnCheckedImage As Image = Nothing
-    Private _UnCheckedImageBrightune As Image = Nothing
+    Private _UnCheckedImageDimmed As Image = Nothing
 
     ''' <summary>
     ''' Color to be used as bullets when unchecked
@@ -372,11 +372,11 @@ Public Class WeekdayGrid
 
                             If Hour(_day, _hour) Then
                                 If _CheckedImage IsNot Nothing Then
-                                    e.Graphics.DrawImage(If(Me.Enabled, _CheckedImage, _CheckedImageBrightune), _fullDayColumnWidth + _x + (hourWidth / 2) - ((cellWidth - (_CheckedImagePadding * 2)) / 2), _fullHourRowHeight + _Y + (daysHeight / 2) - ((cellHeight - (_CheckedImagePadding * 2)) / 2), cellWidth - (_CheckedImagePadding * 2), cellHeight - (_CheckedImagePadding * 2))
+                                    e.Graphics.DrawImage(If(Me.Enabled, _CheckedImage, _CheckedImageDimmed), _fullDayColumnWidth + _x + (hourWidth / 2) - ((cellWidth - (_CheckedImagePadding * 2)) / 2), _fullHourRowHeight + _Y + (daysHeight / 2) - ((cellHeight - (_CheckedImagePadding * 2)) / 2), cellWidth - (_CheckedImagePadding * 2), cellHeight - (_CheckedImagePadding * 2))
                                 End If
                             Else
                                 If _UnCheckedImage IsNot Nothing Then
-                                    e.Graphics.DrawImage(If(Me.Enabled, _UnCheckedImage, _UnCheckedImageBrightune), _fullDayColumnWidth + _x + (hourWidth / 2) - ((cellWidth - (_UnCheckedImagePadding * 2)) / 2), _fullHourRowHeight + _Y + (daysHeight / 2) - ((cellHeight - (_UnCheckedImagePadding * 2)) / 2), cellWidth - (_UnCheckedImagePadding * 2), cellHeight - (_UnCheckedImagePadding * 2))
+                                    e.Graphics.DrawImage(If(Me.Enabled, _UnCheckedImage, _UnCheckedImageDimmed), _fullDayColumnWidth + _x + (hourWidth / 2) - ((cellWidth - (_UnCheckedImagePadding * 2)) / 2), _fullHourRowHeight + _Y + (daysHeight / 2) - ((cellHeight - (_UnCheckedImagePadding * 2)) / 2), cellWidth - (_UnCheckedImagePadding * 2), cellHeight - (_UnCheckedImagePadding * 2))
                                 End If
                             End If
 

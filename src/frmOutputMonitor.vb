@@ -19,12 +19,12 @@ Public Class frmOutputMonitor
 
         ' Add any initialization after the InitializeComponent() call.
 
-        LoadAllDevicess()
+        LoadAllDevices()
 
 
     End Sub
 
-    Private Function LoadAllDevicess()
+    Private Function LoadAllDevices()
 
         ' Resume Next applies only when IsDebugMode() is False.
         If AppHost.AppHelpers.IsDebugMode() = True Then
@@ -41,7 +41,7 @@ Public Class frmOutputMonitor
             Dim oData As BASS_DEVICEINFO = BASS_GetDeviceInfo(i)
             If Not oData Is Nothing Then
                 ' The item keeps i, the BASS device number, not its position in the combo.
-                cboDevices.Properties.Items.Add(New DeviceInfo2(oData.name, i, DriverType.WASAPI, 0, 0))
+                cboDevices.Properties.Items.Add(New DeviceInfo(oData.name, i, DriverType.WASAPI, 0, 0))
             End If
         Next i
 

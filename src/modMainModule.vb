@@ -17,14 +17,14 @@ Public Class LoggingClass
     Private LogFileName As String = DateTime.Now.ToString("yyyy-MM-dd") & " " & strAppName & " LorreRio LiveStream" & If(AppHelpers.ProfileName = "", "", " " & AppHelpers.ProfileName) & " Event Log.log"
     Public DebuggingOn As Boolean = True
 #Region "Timers"
-    Private WithEvents tmrStuff As New Timer
+    Private WithEvents tmrLogFileName As New Timer
 #End Region
 #Region "Timer Events"
     ''' <summary>
     ''' Rebuilds the name every second so that writes after midnight go to the new day's file
     ''' without a restart.
     ''' </summary>
-    Private Sub tmrStuff_Tick(sender As Object, e As EventArgs) Handles tmrStuff.Tick
+    Private Sub tmrLogFileName_Tick(sender As Object, e As EventArgs) Handles tmrLogFileName.Tick
         On Error Resume Next
         ' 1 second
 
@@ -34,8 +34,8 @@ Public Class LoggingClass
 
     Public Sub New()
 
-        tmrStuff.Interval = 1000 ' 1 sec
-        tmrStuff.Enabled = True
+        tmrLogFileName.Interval = 1000 ' 1 sec
+        tmrLogFileName.Enabled = True
 
     End Sub
 
