@@ -65,6 +65,8 @@ Public Class AudioJobsTests
         Dim logs As String = Path.Combine(Folder, "logs")
         If Directory.Exists(logs) Then Directory.Delete(logs, True)
         Directory.CreateDirectory(logs)
+        ' Started just before a minute turns, the first file and the first split would come together.
+        If Now.Second >= 55 Then Threading.Thread.Sleep((61 - Now.Second) * 1000)
         Ui.Run(Sub()
                    Dim main As frmMainNew = Ui.StartProgram(settings:="LogWhenCasting=1;LogToFileType=4;LoggingSplit=1;LogPath=" & logs)
                    Assert.True(Ui.Wait(Function() Directory.GetFiles(logs, "*.wav").Length = 1, 5))
